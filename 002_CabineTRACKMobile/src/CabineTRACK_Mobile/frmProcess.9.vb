@@ -1,0 +1,184 @@
+Imports App.Configuration
+Imports RenleTro.CabineTRACK.Omega
+Imports RenleTro.Logger
+Imports RenleTro.RFID.EPCglobal
+Namespace CabineTRACK_Mobile
+Partial Public Class frmProcess
+   Inherits System.Windows.Forms.Form
+
+#Region " Fields "
+
+#End Region 'Fields
+
+''' <summary>
+''' Puts ActionButton4 and ActionButton5 on one row at Top 243, at Left 3 and Left 172. At width 65
+''' each, the row spans 3–68 and 172–237.
+''' </summary>
+Private Sub ArrangeButtons()
+   Try
+      With ActionButton4
+         .Height = 22
+         .Width = 65
+         .Top = 243
+         .Left = 3
+         .Visible = True
+         .BringToFront()
+      End With
+
+      With ActionButton5
+         .Height = 22
+         .Width = 65
+         .Top = 243
+         .Left = 172
+         .Visible = True
+         .BringToFront()
+      End With
+   Catch ex As Exception
+      AppLogger.LogMsgUncond(LogLevel.TRACE, "{0}.{1}(): {2}", Me.Name, "EnableControls", ex.ToString)
+      Return
+   End Try
+End Sub
+
+Private Sub ShowActionButtons()
+   Try
+      ActionButton4.Visible = True
+      ActionButton4.BringToFront()
+
+      ActionButton5.Visible = True
+      ActionButton5.BringToFront()
+   Catch ex As Exception
+      AppLogger.LogMsgUncond(LogLevel.TRACE, "{0}.{1}(): {2}", Me.Name, "ShowBackspace", ex.ToString)
+      Return
+   End Try
+End Sub
+
+''' <summary>
+''' ActionButton3 takes the same spot as ActionButton4 (Left 3, Top 243). Whichever was brought to
+''' front last sits on top if both are visible.
+''' </summary>
+Private Sub ArrangeNavButtons()
+   Try
+      With ActionButton3
+         .Height = 22
+         .Width = 65
+         .Top = 243
+         .Left = 3
+         .Visible = True
+         .BringToFront()
+      End With
+
+      With ActionButton5
+         .Height = 22
+         .Width = 65
+         .Top = 243
+         .Left = 172
+         .Visible = True
+         .BringToFront()
+      End With
+   Catch ex As Exception
+      AppLogger.LogMsgUncond(LogLevel.TRACE, "{0}.{1}(): {2}", Me.Name, "EnableAllControls", ex.ToString)
+      Return
+   End Try
+End Sub
+
+Private Sub ShowPrintButtons()
+   Try
+      ActionButton6.Visible = True
+      ActionButton5.Visible = True
+   Catch ex As Exception
+      AppLogger.LogMsgUncond(LogLevel.TRACE, "{0}.{1}(): {2}", Me.Name, "ShowRTMsOrCRs", ex.ToString)
+      Return
+   End Try
+End Sub
+
+Private Sub ShowNavButtons()
+   Try
+      ActionButton3.Visible = True
+      ActionButton5.Visible = True
+   Catch ex As Exception
+      AppLogger.LogMsgUncond(LogLevel.TRACE, "{0}.{1}(): {2}", Me.Name, "ShowCRcontrols", ex.ToString)
+      Return
+   End Try
+End Sub
+
+Private Sub InitializeProcess(ByVal processName As String)
+   Try
+      ' Hiding runs first so the Visible = True set by ArrangeButtons is the state that stays.
+      HideActionButtons()
+      ArrangeButtons()
+   Catch ex As Exception
+      AppLogger.LogMsgUncond(LogLevel.TRACE, "{0}.{1}(): {2}", Me.Name, "InitializeProcess", ex.ToString)
+      Return
+   End Try
+End Sub
+
+''' <summary>
+''' Restores the red and white alert colours so the next alert starts from the same look.
+''' </summary>
+Private Sub ResetAlert(ByVal sender As Object, ByVal e As EventArgs) Handles PollTimer.Tick
+   StatusLabel2.Text = String.Empty
+   AlertPanel.Visible = False
+   AlertPanel.BackColor = Color.Red
+   AlertLabel.ForeColor = Color.White
+   AlertLabel.Text = String.Empty
+   ' Disabling here makes each start of PollTimer clear the alert only once.
+   PollTimer.Enabled = False
+   ResetScreen()
+End Sub
+
+Private Sub ClearSearch(ByVal sender As Object, ByVal e As EventArgs) Handles ActionButton5.Click
+   _filterText = String.Empty
+   ResetScreen()
+End Sub
+
+Private Sub ResetFilter(ByVal sender As Object, ByVal e As EventArgs) Handles secondMenuItem.Click
+   _filterText = String.Empty
+   ResetScreen()
+End Sub
+
+Private Sub CloseForm(ByVal sender As Object, ByVal e As EventArgs) Handles CloseMenuItem.Click
+   Close()
+End Sub
+
+''' <summary>
+''' One-shot: clears the filter once per start but does not refresh the screen, unlike ClearSearch.
+''' </summary>
+Private Sub ToggleReadTimer(ByVal sender As Object, ByVal e As EventArgs) Handles ReadTimer.Tick
+   _filterText = String.Empty
+   ReadTimer.Enabled = False
+End Sub
+
+Private Sub PrintRecord(ByVal sender As Object, ByVal e As EventArgs) Handles ActionButton6.Click
+   Try
+      ' ShowDialog is modal, so the form is disposed and ResetScreen runs only after the dialog
+      ' closes.
+      Using frm As New frmPrint()
+         AppLogger.LogMsg(LogLevel.TRACE, "Printing label {0}", LabelPrinting.CurrentStation.lbl_01)
+         AppLogger.LogMsg(LogLevel.TRACE, "Printing for station {0}", LabelPrinting.CurrentStation.Name)
+         frm.mStationRw = LabelPrinting.CurrentStation
+         frm.IPAddressBox.Text = LabelPrinting.CurrentStation.stn_prt
+         frm.mDailyRecrd = _dailyRecord
+         frm.ShowDialog()
+      End Using
+      ResetScreen()
+   Catch ex As Exception
+   End Try
+End Sub
+
+Public Class TheTagRead
+   Public TheTag As LLRPControl.TagActivity = Nothing
+   Public SerializedTIDString As String = String.Empty
+   Public RSSI As Integer = 0
+
+   ''' <summary>
+   ''' SigStrgh defaults to 0 when the caller has no signal strength.
+   ''' </summary>
+   Public Sub New(ByVal Tag As LLRPControl.TagActivity, ByVal ID As String, Optional ByVal SigStrgh As Integer = 0)
+      TheTag = Tag
+      SerializedTIDString = ID
+      RSSI = SigStrgh
+   End Sub
+End Class
+
+End Class
+End Namespace
