@@ -38,6 +38,12 @@ Public Module CabineTRACKData
         
         NoResponse = 7
         
+        GeneralError = 8
+        
+        saveFailed = 9
+        
+        InvalidAuthToken = 10
+        
         ''' <summary>
         ''' 255 stands apart from the 0 to 7 run, leaving 8 to 254 unused.
         ''' </summary>

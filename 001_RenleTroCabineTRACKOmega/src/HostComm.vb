@@ -51,10 +51,10 @@ Public Class HostComm
     ''' </summary>
     Public Function GetVersion(ByRef Version As String) As Boolean
         Dim RetVal As Boolean = CType(False, Boolean)
-        Dim dc As RenleTro.CabineTRACKData.CabineTRACKDataClient
+        Dim dc As CabineTRACKDataClient
         ' Each call builds a new client from the current binding and endpoint, so a host uri
         ' changed through SetHostUri applies from the next call on.
-        dc = New RenleTro.CabineTRACKData.CabineTRACKDataClient(_BasicHttpBinding, _BasicHttpEndpoint)
+        dc = New CabineTRACKDataClient(_BasicHttpBinding, _BasicHttpEndpoint)
         Try
             Version = dc.GetVersion()
             RetVal = CType(True, Boolean)
@@ -74,8 +74,8 @@ Public Class HostComm
     ''' <returns>The AuthenticationReply object</returns>
     Public Function AuthenticateStation(ByVal ActivationKey As String) As AuthenticationReply
         Dim RetVal As Boolean = CType(False, Boolean)
-        Dim SvcProxy As RenleTro.CabineTRACKData.CabineTRACKDataClient
-        SvcProxy = New RenleTro.CabineTRACKData.CabineTRACKDataClient(_BasicHttpBinding, _BasicHttpEndpoint)
+        Dim SvcProxy As CabineTRACKDataClient
+        SvcProxy = New CabineTRACKDataClient(_BasicHttpBinding, _BasicHttpEndpoint)
         Dim LogOnResult As AuthenticationReply = Nothing
         Try
             LogOnResult = SvcProxy.AuthenticateStation(ActivationKey)
@@ -102,8 +102,8 @@ Public Class HostComm
     ''' </summary>
     Public Function StationLogOn(ByVal AuthToken As String, ByVal StationNumber As Integer) As Station
         Dim RetVal As Boolean = CType(False, Boolean)
-        Dim SvcProxy As RenleTro.CabineTRACKData.CabineTRACKDataClient
-        SvcProxy = New RenleTro.CabineTRACKData.CabineTRACKDataClient(_BasicHttpBinding, _BasicHttpEndpoint)
+        Dim SvcProxy As CabineTRACKDataClient
+        SvcProxy = New CabineTRACKDataClient(_BasicHttpBinding, _BasicHttpEndpoint)
         Dim LogOnResult As Station = Nothing
         Try
             LogOnResult = SvcProxy.StationLogOn(AuthToken, StationNumber)
@@ -126,8 +126,8 @@ Public Class HostComm
     ''' </summary>
     Public Function StationLogOff(ByVal AuthToken As String) As AuthenticationReply
         Dim RetVal As Boolean = CType(False, Boolean)
-        Dim SvcProxy As RenleTro.CabineTRACKData.CabineTRACKDataClient
-        SvcProxy = New RenleTro.CabineTRACKData.CabineTRACKDataClient(_BasicHttpBinding, _BasicHttpEndpoint)
+        Dim SvcProxy As CabineTRACKDataClient
+        SvcProxy = New CabineTRACKDataClient(_BasicHttpBinding, _BasicHttpEndpoint)
         Dim LogOffResult As AuthenticationReply = Nothing
         Try
             LogOffResult = SvcProxy.StationLogOff(AuthToken)
@@ -149,8 +149,8 @@ Public Class HostComm
     ''' </summary>
     Public Function StationDisconnect(ByVal AuthToken As String) As AuthenticationReply
         Dim RetVal As Boolean = CType(False, Boolean)
-        Dim SvcProxy As RenleTro.CabineTRACKData.CabineTRACKDataClient
-        SvcProxy = New RenleTro.CabineTRACKData.CabineTRACKDataClient(_BasicHttpBinding, _BasicHttpEndpoint)
+        Dim SvcProxy As CabineTRACKDataClient
+        SvcProxy = New CabineTRACKDataClient(_BasicHttpBinding, _BasicHttpEndpoint)
         Dim DisconnectResult As AuthenticationReply = Nothing
         Try
             DisconnectResult = SvcProxy.StationDisconnect(AuthToken)
@@ -173,9 +173,9 @@ Public Class HostComm
     ''' </summary>
     Public Function SetStationStatus(ByVal AuthToken As String, ByVal UpTime As TimeSpan, ByVal StnStatus As StationStatus) As AuthenticationReply
         Dim RetVal As Boolean = CType(False, Boolean)
-        Dim SvcProxy As RenleTro.CabineTRACKData.CabineTRACKDataClient
+        Dim SvcProxy As CabineTRACKDataClient
         Dim StatusResult As AuthenticationReply = Nothing
-        SvcProxy = New RenleTro.CabineTRACKData.CabineTRACKDataClient(_BasicHttpBinding, _BasicHttpEndpoint)
+        SvcProxy = New CabineTRACKDataClient(_BasicHttpBinding, _BasicHttpEndpoint)
         Try
             ' Fields are unpadded and joined with spaces. For example, 1 day 2 h 3 min 4 s 5
             ' ms gives "Dy:1 Hr:2 Mn:3 Sc:4 Ms:5". Hours never exceed 23 because whole days go
@@ -198,9 +198,9 @@ Public Class HostComm
 
     Public Function SendTagObservation(ByVal AuthToken As String, ByVal TagObs As TagObservation) As AuthenticationReply
         Dim RetVal As Boolean = CType(False, Boolean)
-        Dim SvcProxy As RenleTro.CabineTRACKData.CabineTRACKDataClient
+        Dim SvcProxy As CabineTRACKDataClient
         Dim ObsResult As AuthenticationReply = Nothing
-        SvcProxy = New RenleTro.CabineTRACKData.CabineTRACKDataClient(_BasicHttpBinding, _BasicHttpEndpoint)
+        SvcProxy = New CabineTRACKDataClient(_BasicHttpBinding, _BasicHttpEndpoint)
         Try
             ObsResult = SvcProxy.LogTagObservation(AuthToken, TagObs)
             RetVal = CType(ObsResult.IsTxError, Boolean) = CType(False, Boolean)
@@ -217,8 +217,8 @@ Public Class HostComm
 
     Public Function GetWhyReasonCodeTable(ByVal AuthToken As String) As WhyReworkResult
         Dim RetVal As Boolean = CType(False, Boolean)
-        Dim SvcProxy As RenleTro.CabineTRACKData.CabineTRACKDataClient
-        SvcProxy = New RenleTro.CabineTRACKData.CabineTRACKDataClient(_BasicHttpBinding, _BasicHttpEndpoint)
+        Dim SvcProxy As CabineTRACKDataClient
+        SvcProxy = New CabineTRACKDataClient(_BasicHttpBinding, _BasicHttpEndpoint)
         Dim WhyReasonResult As WhyReworkResult = Nothing
         Try
             ' Returns Nothing when the call throws or the service returns Nothing, and
@@ -236,8 +236,8 @@ Public Class HostComm
 
     Public Function GetDailyTable(ByVal AuthToken As String, ByVal BarCode As String, ByVal TagTID As String) As DailyTable
         Dim RetVal As Boolean = CType(False, Boolean)
-        Dim SvcProxy As RenleTro.CabineTRACKData.CabineTRACKDataClient
-        SvcProxy = New RenleTro.CabineTRACKData.CabineTRACKDataClient(_BasicHttpBinding, _BasicHttpEndpoint)
+        Dim SvcProxy As CabineTRACKDataClient
+        SvcProxy = New CabineTRACKDataClient(_BasicHttpBinding, _BasicHttpEndpoint)
         Dim ResultTable As DailyTable = Nothing
         Try
             ResultTable = SvcProxy.GetDailyTable(AuthToken, BarCode, TagTID)
@@ -252,8 +252,8 @@ Public Class HostComm
 
     Public Function GetDailyRecord(ByVal AuthToken As String, ByVal BarCode As String, ByVal TagTID As String) As DailyRecord
         Dim RetVal As Boolean = CType(False, Boolean)
-        Dim SvcProxy As RenleTro.CabineTRACKData.CabineTRACKDataClient
-        SvcProxy = New RenleTro.CabineTRACKData.CabineTRACKDataClient(_BasicHttpBinding, _BasicHttpEndpoint)
+        Dim SvcProxy As CabineTRACKDataClient
+        SvcProxy = New CabineTRACKDataClient(_BasicHttpBinding, _BasicHttpEndpoint)
         Dim ResultTable As DailyRecord = Nothing
         Try
             ResultTable = SvcProxy.GetDailyRecord(AuthToken, BarCode, TagTID)
@@ -268,8 +268,8 @@ Public Class HostComm
 
     Public Function GetInspectorRecord(ByVal AuthToken As String, ByVal InspectorCode As String) As InspectdrRecord
         Dim RetVal As Boolean = CType(False, Boolean)
-        Dim SvcProxy As RenleTro.CabineTRACKData.CabineTRACKDataClient
-        SvcProxy = New RenleTro.CabineTRACKData.CabineTRACKDataClient(_BasicHttpBinding, _BasicHttpEndpoint)
+        Dim SvcProxy As CabineTRACKDataClient
+        SvcProxy = New CabineTRACKDataClient(_BasicHttpBinding, _BasicHttpEndpoint)
         Dim InspectorInfo As InspectdrRecord = Nothing
         Try
             InspectorInfo = SvcProxy.GetInspectorRecord(AuthToken, InspectorCode)

@@ -73,7 +73,7 @@ Public Class HostControl
         Public ReadOnly Property IsError() As Boolean
             Get
                 ' Only codes greater than NoError count as errors.
-                Return (ErrCode > CabineTRACKData.ErrorCode.NoError)
+                Return (ErrCode > CabineTRACKData.ErrorCode.Success)
             End Get
         End Property
     End Class
@@ -102,7 +102,7 @@ Public Class HostControl
 
         m_ForceConnectionReset = New ManualResetEvent(False)
 
-        m_LastErrCode = CabineTRACKData.ErrorCode.NoError
+        m_LastErrCode = CabineTRACKData.ErrorCode.Success
         m_LastErrMsg = ""
         m_AutoLogOnStation = ConstantPool.GetInt32(1876) <> 0
         m_ReportedStationStatus = New HostComm.StationStatus(ConstantPool.GetInt32(1880) <> 0, ConstantPool.GetInt32(1884) <> 0, ConstantPool.GetInt32(1888) <> 0)
@@ -111,8 +111,9 @@ Public Class HostControl
 
         m_TagObservationQueue = New BlockingQueue(Of TagObservation)(ConstantPool.GetInt32(1892))
         m_ControlEvents = New BlockingQueue(Of CtrlEvent)(ConstantPool.GetInt32(1896))
+        m_TagObservationCounter = New TagObservationCounter(m_TagObservationQueue)
 
-        m_RestartEvent = New Threading.ManualResetEvent(False)
+        m_RestartEvent = New ManualResetEvent(False)
         m_ForceNeedStatusUpdateEvent = New ManualResetEvent(False)
 
         m_HostUri = HostUri
@@ -504,7 +505,7 @@ Public Class HostControl
     Private m_ResetTimestamp As DateTime
     Private m_LastLogOnTimestamp As DateTime
     Private m_AutoLogOnStation As Boolean
-    Private m_RestartEvent As Threading.ManualResetEvent
+    Private m_RestartEvent As ManualResetEvent
     Private m_ForceNeedStatusUpdateEvent As ManualResetEvent
     Private m_ReportedStationStatus As HostComm.StationStatus
     Private m_TagObservationCounter As TagObservationCounter
@@ -926,7 +927,7 @@ Public Class HostControl
                     ' force update
                     ReplyCode = m_Comm.SendTagObservation(m_AuthReplyCode.AuthToken, TagObs)
                 End If
-            ElseIf ReplyCode.ErrCode = CabineTRACKData.ErrorCode.StationUnauthorized Then
+            ElseIf ReplyCode.ErrCode = CabineTRACKData.ErrorCode.NotAuthorized Then
                 ' StationUnauthorized is retried once with the same token and without
                 ' re-authenticating.
                 ReplyCode = m_Comm.SendTagObservation(m_AuthReplyCode.AuthToken, TagObs)
@@ -938,7 +939,7 @@ Public Class HostControl
         ' InvalidSerialNumber counts as sent, so the caller dequeues that observation. It will
         ' not block the head of the queue on every pass.
         If ReplyCode.IsError AndAlso _
-        (ReplyCode.ErrCode <> CabineTRACKData.ErrorCode.InvalidSerialNumber) Then
+        (ReplyCode.ErrCode <> CabineTRACKData.ErrorCode.InvalidActivationKey) Then
             Return False
         End If
         Return True
@@ -954,7 +955,7 @@ Public Class HostControl
                     ' force update
                     ReplyCode = m_Comm.SendTagObservation(m_AuthReplyCode.AuthToken, TagObs)
                 End If
-            ElseIf ReplyCode.ErrCode = CabineTRACKData.ErrorCode.StationUnauthorized Then
+            ElseIf ReplyCode.ErrCode = CabineTRACKData.ErrorCode.NotAuthorized Then
                 ReplyCode = m_Comm.SendTagObservation(m_AuthReplyCode.AuthToken, TagObs)
             End If
         Catch ex As Exception

@@ -118,8 +118,9 @@ Public Class OMEGA128
 
   Public Property FilterValue() As FilterValues
     Get
-      ' The filter is not stored separately. It is recomputed from the AFI bits on every read.
-      Dim AFI As FilterValues = AFIToFilterValue(Me.AFI)
+      ' The filter is not stored separately. It is recomputed from the PC word's AFI bits on every
+      ' read (Me.AFI is the family's AFI, not this tag's).
+      Dim AFI As FilterValues = Gen2PCToFilterValue(mProtocolControl)
       ValidateFilterValue(AFI)
       Return AFI
     End Get

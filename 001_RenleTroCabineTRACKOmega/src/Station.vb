@@ -100,12 +100,12 @@ Public Class Station
             ' Depends on the numeric order of the ErrorCode values: only codes ranked above alert
             ' count, and ToString uses the same test. Codes from Normal up to alert make both this
             ' and IsTxError false.
-            Return (ErrCode > CabineTRACKData.ErrorCode.alert)
+            Return (ErrCode > CabineTRACKData.ErrorCode.Success)
         End Get
     End Property
     Public ReadOnly Property IsTxError() As Boolean
         Get
-            Return (ErrCode < CabineTRACKData.ErrorCode.Normal) = True
+            Return (ErrCode < CabineTRACKData.ErrorCode.Success) = True
         End Get
     End Property
 
@@ -113,7 +113,7 @@ Public Class Station
     ''' A new record starts as unknown. Whether that counts as IsError or IsTxError depends on where
     ''' unknown sits relative to alert and Normal.
     ''' </summary>
-    <Xml.Serialization.XmlElement(Order:=1)> Public ErrCode As CabineTRACKData.ErrorCode = CabineTRACKData.ErrorCode.unknown
+    <Xml.Serialization.XmlElement(Order:=1)> Public ErrCode As CabineTRACKData.ErrorCode = CabineTRACKData.ErrorCode.Unkown
     ''' <summary>
     ''' With IsNullable, a Nothing message is written as an xsi:nil element rather than being left
     ''' out.
@@ -182,7 +182,7 @@ Public Class Station
 
     Public Overrides Function ToString() As String
         ' An error record prints only its message, not its data fields.
-        If ErrCode > CabineTRACKData.ErrorCode.alert Then
+        If ErrCode > CabineTRACKData.ErrorCode.Success Then
             Return "Station error! " & ErrMsg
         End If
         ' An upper bound of 118 gives 119 slots. A new field needs the bound raised and a

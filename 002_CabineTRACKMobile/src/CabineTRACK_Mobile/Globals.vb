@@ -100,107 +100,107 @@ Module Globals
             ' cleared. The error is logged and alDisplayList stays empty.
             With pStation
 
-                If String.IsNullOrEmpty(.DisplayList_01) Then
-                    .DisplayList_01 = String.Empty
+                If String.IsNullOrEmpty(.DisplayLine01) Then
+                    .DisplayLine01 = String.Empty
                 End If
-                alDisplayList.Add(.DisplayList_01)
+                alDisplayList.Add(.DisplayLine01)
 
-                If String.IsNullOrEmpty(.DisplayList_02) Then
-                    .DisplayList_02 = String.Empty
+                If String.IsNullOrEmpty(.DisplayLine02) Then
+                    .DisplayLine02 = String.Empty
                 End If
-                alDisplayList.Add(.DisplayList_02)
+                alDisplayList.Add(.DisplayLine02)
 
-                If String.IsNullOrEmpty(.DisplayList_03) Then
-                    .DisplayList_03 = String.Empty
+                If String.IsNullOrEmpty(.DisplayLine03) Then
+                    .DisplayLine03 = String.Empty
                 End If
-                alDisplayList.Add(.DisplayList_03)
+                alDisplayList.Add(.DisplayLine03)
 
-                If String.IsNullOrEmpty(.DisplayList_04) Then
-                    .DisplayList_04 = String.Empty
+                If String.IsNullOrEmpty(.DisplayLine04) Then
+                    .DisplayLine04 = String.Empty
                 End If
-                alDisplayList.Add(.DisplayList_04)
+                alDisplayList.Add(.DisplayLine04)
 
-                If String.IsNullOrEmpty(.DisplayList_05) Then
-                    .DisplayList_05 = String.Empty
+                If String.IsNullOrEmpty(.DisplayLine05) Then
+                    .DisplayLine05 = String.Empty
                 End If
-                alDisplayList.Add(.DisplayList_05)
+                alDisplayList.Add(.DisplayLine05)
 
-                If String.IsNullOrEmpty(.DisplayList_06) Then
-                    .DisplayList_06 = String.Empty
+                If String.IsNullOrEmpty(.DisplayLine06) Then
+                    .DisplayLine06 = String.Empty
                 End If
-                alDisplayList.Add(.DisplayList_06)
+                alDisplayList.Add(.DisplayLine06)
 
-                If String.IsNullOrEmpty(.DisplayList_07) Then
-                    .DisplayList_07 = String.Empty
+                If String.IsNullOrEmpty(.DisplayLine07) Then
+                    .DisplayLine07 = String.Empty
                 End If
-                alDisplayList.Add(.DisplayList_07)
+                alDisplayList.Add(.DisplayLine07)
 
-                If String.IsNullOrEmpty(.DisplayList_08) Then
-                    .DisplayList_08 = String.Empty
+                If String.IsNullOrEmpty(.DisplayLine08) Then
+                    .DisplayLine08 = String.Empty
                 End If
-                alDisplayList.Add(.DisplayList_08)
+                alDisplayList.Add(.DisplayLine08)
 
-                If String.IsNullOrEmpty(.DisplayList_09) Then
-                    .DisplayList_09 = String.Empty
+                If String.IsNullOrEmpty(.DisplayLine09) Then
+                    .DisplayLine09 = String.Empty
                 End If
-                alDisplayList.Add(.DisplayList_09)
+                alDisplayList.Add(.DisplayLine09)
 
-                If String.IsNullOrEmpty(.DisplayList_10) Then
-                    .DisplayList_10 = String.Empty
+                If String.IsNullOrEmpty(.DisplayLine10) Then
+                    .DisplayLine10 = String.Empty
                 End If
-                alDisplayList.Add(.DisplayList_10)
+                alDisplayList.Add(.DisplayLine10)
 
-                If String.IsNullOrEmpty(.DisplayList_11) Then
-                    .DisplayList_11 = String.Empty
+                If String.IsNullOrEmpty(.DisplayLine11) Then
+                    .DisplayLine11 = String.Empty
                 End If
-                alDisplayList.Add(.DisplayList_11)
+                alDisplayList.Add(.DisplayLine11)
 
-                If String.IsNullOrEmpty(.DisplayList_12) Then
-                    .DisplayList_12 = String.Empty
+                If String.IsNullOrEmpty(.DisplayLine12) Then
+                    .DisplayLine12 = String.Empty
                 End If
-                alDisplayList.Add(.DisplayList_12)
+                alDisplayList.Add(.DisplayLine12)
 
                 ' An empty DisplayList_13 adds no entry, shifting the later fields up one index.
-                If Not String.IsNullOrEmpty(.DisplayList_13) Then
+                If Not String.IsNullOrEmpty(.DisplayLine13) Then
 
 
-                    alDisplayList.Add(.DisplayList_13)
+                    alDisplayList.Add(.DisplayLine13)
                 End If
 
-                If String.IsNullOrEmpty(.DisplayList_14) Then
-                    .DisplayList_14 = String.Empty
+                If String.IsNullOrEmpty(.DisplayLine14) Then
+                    .DisplayLine14 = String.Empty
                 End If
-                alDisplayList.Add(.DisplayList_14)
+                alDisplayList.Add(.DisplayLine14)
 
-                If String.IsNullOrEmpty(.DisplayList_15) Then
-                    .DisplayList_15 = String.Empty
+                If String.IsNullOrEmpty(.DisplayLine15) Then
+                    .DisplayLine15 = String.Empty
                 End If
-                alDisplayList.Add(.DisplayList_15)
+                alDisplayList.Add(.DisplayLine15)
 
-                If String.IsNullOrEmpty(.DisplayList_16) Then
-                    .DisplayList_16 = String.Empty
+                If String.IsNullOrEmpty(.DisplayLine16) Then
+                    .DisplayLine16 = String.Empty
                 End If
-                alDisplayList.Add(.DisplayList_16)
+                alDisplayList.Add(.DisplayLine16)
 
-                If String.IsNullOrEmpty(.DisplayList_17) Then
-                    .DisplayList_17 = String.Empty
+                If String.IsNullOrEmpty(.DisplayLine17) Then
+                    .DisplayLine17 = String.Empty
                 End If
-                alDisplayList.Add(.DisplayList_17)
+                alDisplayList.Add(.DisplayLine17)
 
-                If String.IsNullOrEmpty(.DisplayList_18) Then
-                    .DisplayList_18 = String.Empty
+                If String.IsNullOrEmpty(.DisplayLine18) Then
+                    .DisplayLine18 = String.Empty
                 End If
-                alDisplayList.Add(.DisplayList_18)
+                alDisplayList.Add(.DisplayLine18)
 
-                If String.IsNullOrEmpty(.DisplayList_19) Then
-                    .DisplayList_19 = String.Empty
+                If String.IsNullOrEmpty(.DisplayLine19) Then
+                    .DisplayLine19 = String.Empty
                 End If
-                alDisplayList.Add(.DisplayList_19)
+                alDisplayList.Add(.DisplayLine19)
 
-                If String.IsNullOrEmpty(.DisplayList_20) Then
-                    .DisplayList_20 = String.Empty
+                If String.IsNullOrEmpty(.DisplayLine20) Then
+                    .DisplayLine20 = String.Empty
                 End If
-                alDisplayList.Add(.DisplayList_20)
+                alDisplayList.Add(.DisplayLine20)
 
             End With
 

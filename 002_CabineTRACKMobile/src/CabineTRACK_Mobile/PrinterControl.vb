@@ -210,35 +210,35 @@ Public Class PrinterControl : Inherits RenleTro.Threading.ThreadManager
                 alPrintList = New ArrayList
             End If
 
-            RenleTro.Logger.AppLogger.LogMsg(RenleTro.Logger.LogLevel.Verbose, "LoadDisplayList() Enqueue Station", pStation.lbl_01)
+            RenleTro.Logger.AppLogger.LogMsg(RenleTro.Logger.LogLevel.Verbose, "LoadDisplayList() Enqueue Station", pStation.Label01)
             ' Nothing or empty label fields are set to String.Empty on pStation itself, so the
             ' caller's object changes. On success the list holds twelve entries, lbl_01 at index 0
             ' through lbl_12 at index 11.
             With pStation
-                If (String.IsNullOrEmpty(.lbl_01) = True) Then .lbl_01 = String.Empty
-                Dim idx1 As Integer = alPrintList.Add(.lbl_01)
-                If (String.IsNullOrEmpty(.lbl_02) = True) Then .lbl_02 = String.Empty
-                Dim idx2 As Integer = alPrintList.Add(.lbl_02)
-                If (String.IsNullOrEmpty(.lbl_03) = True) Then .lbl_03 = String.Empty
-                alPrintList.Add(.lbl_03)
-                If (String.IsNullOrEmpty(.lbl_04) = True) Then .lbl_04 = String.Empty
-                Dim idx4 As Integer = alPrintList.Add(.lbl_04)
-                If (String.IsNullOrEmpty(.lbl_05) = True) Then .lbl_05 = String.Empty
-                Dim idx5 As Integer = alPrintList.Add(.lbl_05)
-                If (String.IsNullOrEmpty(.lbl_06) = True) Then .lbl_06 = String.Empty
-                Dim idx6 As Integer = alPrintList.Add(.lbl_06)
-                If (String.IsNullOrEmpty(.lbl_07) = True) Then .lbl_07 = String.Empty
-                alPrintList.Add(.lbl_07)
-                If (String.IsNullOrEmpty(.lbl_08) = True) Then .lbl_08 = String.Empty
-                Dim idx8 As Integer = alPrintList.Add(.lbl_08)
-                If (String.IsNullOrEmpty(.lbl_09) = True) Then .lbl_09 = String.Empty
-                Dim idx9 As Integer = alPrintList.Add(.lbl_09)
-                If (String.IsNullOrEmpty(.lbl_10) = True) Then .lbl_10 = String.Empty
-                Dim idx10 As Integer = alPrintList.Add(.lbl_10)
-                If (String.IsNullOrEmpty(.lbl_11) = True) Then .lbl_11 = String.Empty
-                Dim idx11 As Integer = alPrintList.Add(.lbl_11)
-                If (String.IsNullOrEmpty(.lbl_12) = True) Then .lbl_12 = String.Empty
-                Dim idx12 As Integer = alPrintList.Add(.lbl_12)
+                If (String.IsNullOrEmpty(.Label01) = True) Then .Label01 = String.Empty
+                Dim idx1 As Integer = alPrintList.Add(.Label01)
+                If (String.IsNullOrEmpty(.Label02) = True) Then .Label02 = String.Empty
+                Dim idx2 As Integer = alPrintList.Add(.Label02)
+                If (String.IsNullOrEmpty(.Label03) = True) Then .Label03 = String.Empty
+                alPrintList.Add(.Label03)
+                If (String.IsNullOrEmpty(.Label04) = True) Then .Label04 = String.Empty
+                Dim idx4 As Integer = alPrintList.Add(.Label04)
+                If (String.IsNullOrEmpty(.Label05) = True) Then .Label05 = String.Empty
+                Dim idx5 As Integer = alPrintList.Add(.Label05)
+                If (String.IsNullOrEmpty(.Label06) = True) Then .Label06 = String.Empty
+                Dim idx6 As Integer = alPrintList.Add(.Label06)
+                If (String.IsNullOrEmpty(.Label07) = True) Then .Label07 = String.Empty
+                alPrintList.Add(.Label07)
+                If (String.IsNullOrEmpty(.Label08) = True) Then .Label08 = String.Empty
+                Dim idx8 As Integer = alPrintList.Add(.Label08)
+                If (String.IsNullOrEmpty(.Label09) = True) Then .Label09 = String.Empty
+                Dim idx9 As Integer = alPrintList.Add(.Label09)
+                If (String.IsNullOrEmpty(.Label10) = True) Then .Label10 = String.Empty
+                Dim idx10 As Integer = alPrintList.Add(.Label10)
+                If (String.IsNullOrEmpty(.Label11) = True) Then .Label11 = String.Empty
+                Dim idx11 As Integer = alPrintList.Add(.Label11)
+                If (String.IsNullOrEmpty(.Label12) = True) Then .Label12 = String.Empty
+                Dim idx12 As Integer = alPrintList.Add(.Label12)
             End With
         Catch ex As Exception
             RenleTro.Logger.AppLogger.LogMsg(RenleTro.Logger.LogLevel.Exception, "LoadDisplayList() Unhandled error loading ArrayList [{0}].", ex.ToString())

@@ -29,7 +29,7 @@ Public Class frmConfig
         InitControlValues()
 
         VersionLabel.Text = String.Format(VersionLabel.Tag.ToString, _
-          AppHost.Application2.Info.Version.ToString)
+          My.Application.Info.Version.ToString)
     End Sub
 
     Protected Overrides Sub OnClosing(ByVal e As System.ComponentModel.CancelEventArgs)
@@ -56,15 +56,15 @@ Public Class frmConfig
     Private Sub InitControlValues()
         ' This replaces the array declared above. Indexes 0 and 1 are read next, so the converted
         ' string must yield at least two entries.
-        mEnabledAntennas = TicketCodes.StringToBits(SettingsModule.Settings.Antennas)
+        mEnabledAntennas = GlobalFunctions.GetAntennaPositionsFromString(My.Settings.EnabledAntennas)
 
         Antenna1CheckBox.Checked = mEnabledAntennas(0)
         Antenna2CheckBox.Checked = mEnabledAntennas(1)
 
         ' Both power fields accept 0 to 3000.
-        Me.mFV.AddDouble(Me.InitPowerTextBox, SettingsModule.Settings.InitialPower, 0, 3000, 0, False, False)
-        Me.mFV.AddDouble(Me.InventoryPowerTextBox, SettingsModule.Settings.InventoryPower, 0, 3000, 0, False, False)
-        Me.mFV.AddIPAddress(Me.HostIpTextBox, SettingsModule.Settings.HostIPAddress)
+        Me.mFV.AddDouble(Me.InitPowerTextBox, My.Settings.InitTxPower_dBm, 0, 3000, 0, False, False)
+        Me.mFV.AddDouble(Me.InventoryPowerTextBox, My.Settings.InventoryTxPower_dBm, 0, 3000, 0, False, False)
+        Me.mFV.AddIPAddress(Me.HostIpTextBox, My.Settings.HostIPAddress)
     End Sub
 
     Private Function SetControlValues() As Boolean
@@ -123,12 +123,12 @@ Public Class frmConfig
         ' settings string are written back unchanged.
         mEnabledAntennas(0) = Antenna1CheckBox.Checked
         mEnabledAntennas(1) = Antenna2CheckBox.Checked
-        SettingsModule.Settings.Antennas = TicketCodes.BitsToString(mEnabledAntennas)
+        My.Settings.EnabledAntennas = GlobalFunctions.GetAntennaPositionsAsString(mEnabledAntennas)
         ' CDbl is reached only after SetControlValues has accepted both power fields.
-        SettingsModule.Settings.InventoryPower = CDbl(Me.InventoryPowerTextBox.Text)
-        SettingsModule.Settings.InitialPower = CDbl(Me.InitPowerTextBox.Text)
-        SettingsModule.Settings.HostIPAddress = Me.HostIpTextBox.Text
-        SettingsModule.Settings.Save()
+        My.Settings.InventoryTxPower_dBm = CDbl(Me.InventoryPowerTextBox.Text)
+        My.Settings.InitTxPower_dBm = CDbl(Me.InitPowerTextBox.Text)
+        My.Settings.HostIPAddress = Me.HostIpTextBox.Text
+        My.Settings.Save()
     End Sub
 
 #End Region

@@ -11,7 +11,7 @@ Public Class frmLocate
     Private AudioCtrl As Controller
     Private m_RFIDReader As RFIDReader
     Private locating As Boolean = GlobalVars.byPass
-    Private tmrEmitBeep As Threading.Timer
+    Private tmrEmitBeep As System.Threading.Timer
     Private lastBeepFreq As Integer = GlobalVars.startBeepFreq
 
     Private currentBarCode As OMEGA128
@@ -43,18 +43,18 @@ Public Class frmLocate
         Try
             ' The label's Tag holds the format string, so the designer text is replaced with the
             ' running version.
-            Me.LblVersion.Text = String.Format(Me.LblVersion.Tag.ToString, AppHost.Application2.Info.Version.ToString)
+            Me.LblVersion.Text = String.Format(Me.LblVersion.Tag.ToString, My.Application.Info.Version.ToString)
 
             Logger.AppLogger.Add(New Logger.FileLogger( _
                                   Logger.LogLevel.Info, _
-                                  AppHost.Application2.PersistentAppDataDirectory, _
+                                  My.Application.PersistentAppDataDirectory, _
                                   GlobalVars.LogFname))
 
             Dim rFidPresent As Boolean = Me.InitRFID()
             Dim audioPresent As Boolean = Me.InitAudio()
             ' A due time of -1 creates the beep timer stopped. The 100 ms period has no effect
             ' until Change is called with a real due time.
-            tmrEmitBeep = New Threading.Timer(AddressOf Me.tmrEmitBeep_Elapsed, Nothing, -1, 100)
+            tmrEmitBeep = New System.Threading.Timer(AddressOf Me.tmrEmitBeep_Elapsed, Nothing, -1, 100)
 
             VerticalProgressbar1.Value = 0
             ' Overrides the designer's 2000 ms, so this value is the one in force.
@@ -198,7 +198,7 @@ Public Class frmLocate
             End If
             ' If the constructor throws, currentBarCode keeps its previous value and the caller
             ' gets Nothing, which shows the invalid bar code message.
-            Me.currentBarCode = New OMEGA128(OMEGA128.FilterValues.SSCC_ALLOCATED_TO_LOGISTIC_UNIT, bcStr)
+            Me.currentBarCode = New OMEGA128(OMEGA128.FilterValues.Pallet, bcStr)
             If Me.currentBarCode IsNot Nothing Then
                 Return Me.currentBarCode
             End If

@@ -177,22 +177,22 @@ Public Class frmPrint
 
         Try
             'Build the label string
-            AppLogger.LogMsg(LogLevel.DBG, "Station:{0}", LabelPrinting.CurrentStation.lbl_01)
+            AppLogger.LogMsg(LogLevel.DBG, "Station:{0}", LabelPrinting.CurrentStation.Label01)
             ' Runs before the field lookups below, which read alPrintList.
             LabelPrinting.Printer.LoadDisplayList(LabelPrinting.CurrentStation)
             AppLogger.LogMsg(LogLevel.DBG, LOG_OBJ_PRINTED, mDailyRecrd.ListNum)
-            labelstr = ExtractStringMaxLength(LabelPrinting.ReadRecordValue(LabelPrinting.Printer.alPrintList(GlobalsMod.ListColumns.PRINT1).ToString, mDailyRecrd), 16)
-            truckStr = ExtractStringMaxLength(LabelPrinting.ReadRecordValue(LabelPrinting.Printer.alPrintList(GlobalsMod.ListColumns.PRINT11).ToString, mDailyRecrd), 12)
-            pilstr = ExtractStringMaxLength(LabelPrinting.ReadRecordValue(LabelPrinting.Printer.alPrintList(GlobalsMod.ListColumns.PRINT12).ToString, mDailyRecrd), 8)
-            bookingstr = ExtractStringMaxLength(LabelPrinting.ReadRecordValue(LabelPrinting.Printer.alPrintList(GlobalsMod.ListColumns.PRINT14).ToString, mDailyRecrd), 8)
-            tarestr = ExtractStringMaxLength(LabelPrinting.ReadRecordValue(LabelPrinting.Printer.alPrintList(GlobalsMod.ListColumns.PRINT15).ToString, mDailyRecrd), 4)
-            storageLocationstr = ExtractStringMaxLength(LabelPrinting.ReadRecordValue(LabelPrinting.Printer.alPrintList(GlobalsMod.ListColumns.PRINT17).ToString, mDailyRecrd), 6)
-            rowstr = ExtractStringMaxLength(LabelPrinting.ReadRecordValue(LabelPrinting.Printer.alPrintList(GlobalsMod.ListColumns.PRINT18).ToString, mDailyRecrd), 8)
-            fbestr = ExtractStringMaxLength(LabelPrinting.ReadRecordValue(LabelPrinting.Printer.alPrintList(GlobalsMod.ListColumns.PRINT20).ToString, mDailyRecrd), 2)
-            ibestr = ExtractStringMaxLength(LabelPrinting.ReadRecordValue(LabelPrinting.Printer.alPrintList(GlobalsMod.ListColumns.PRINT22).ToString, mDailyRecrd), 2)
-            product1str = ExtractStringMaxLength(LabelPrinting.ReadRecordValue(LabelPrinting.Printer.alPrintList(GlobalsMod.ListColumns.PRINT23).ToString, mDailyRecrd), 2)
-            product2str = ExtractStringMaxLength(LabelPrinting.ReadRecordValue(LabelPrinting.Printer.alPrintList(GlobalsMod.ListColumns.PRINT24).ToString, mDailyRecrd), 2)
-            product3str = ExtractStringMaxLength(LabelPrinting.ReadRecordValue(LabelPrinting.Printer.alPrintList(GlobalsMod.ListColumns.PRINT25).ToString, mDailyRecrd), 2)
+            labelstr = ExtractStringMaxLength(New clsRFID_Daily.Cmds().GetValue(LabelPrinting.Printer.alPrintList(GlobalsMod.ListColumns.PRINT1).ToString, mDailyRecrd), 16)
+            truckStr = ExtractStringMaxLength(New clsRFID_Daily.Cmds().GetValue(LabelPrinting.Printer.alPrintList(GlobalsMod.ListColumns.PRINT11).ToString, mDailyRecrd), 12)
+            pilstr = ExtractStringMaxLength(New clsRFID_Daily.Cmds().GetValue(LabelPrinting.Printer.alPrintList(GlobalsMod.ListColumns.PRINT12).ToString, mDailyRecrd), 8)
+            bookingstr = ExtractStringMaxLength(New clsRFID_Daily.Cmds().GetValue(LabelPrinting.Printer.alPrintList(GlobalsMod.ListColumns.PRINT14).ToString, mDailyRecrd), 8)
+            tarestr = ExtractStringMaxLength(New clsRFID_Daily.Cmds().GetValue(LabelPrinting.Printer.alPrintList(GlobalsMod.ListColumns.PRINT15).ToString, mDailyRecrd), 4)
+            storageLocationstr = ExtractStringMaxLength(New clsRFID_Daily.Cmds().GetValue(LabelPrinting.Printer.alPrintList(GlobalsMod.ListColumns.PRINT17).ToString, mDailyRecrd), 6)
+            rowstr = ExtractStringMaxLength(New clsRFID_Daily.Cmds().GetValue(LabelPrinting.Printer.alPrintList(GlobalsMod.ListColumns.PRINT18).ToString, mDailyRecrd), 8)
+            fbestr = ExtractStringMaxLength(New clsRFID_Daily.Cmds().GetValue(LabelPrinting.Printer.alPrintList(GlobalsMod.ListColumns.PRINT20).ToString, mDailyRecrd), 2)
+            ibestr = ExtractStringMaxLength(New clsRFID_Daily.Cmds().GetValue(LabelPrinting.Printer.alPrintList(GlobalsMod.ListColumns.PRINT22).ToString, mDailyRecrd), 2)
+            product1str = ExtractStringMaxLength(New clsRFID_Daily.Cmds().GetValue(LabelPrinting.Printer.alPrintList(GlobalsMod.ListColumns.PRINT23).ToString, mDailyRecrd), 2)
+            product2str = ExtractStringMaxLength(New clsRFID_Daily.Cmds().GetValue(LabelPrinting.Printer.alPrintList(GlobalsMod.ListColumns.PRINT24).ToString, mDailyRecrd), 2)
+            product3str = ExtractStringMaxLength(New clsRFID_Daily.Cmds().GetValue(LabelPrinting.Printer.alPrintList(GlobalsMod.ListColumns.PRINT25).ToString, mDailyRecrd), 2)
 
             ' Argument order must match the parameter order of BuildLabelFormat.
             Dim labelFormat As String = PrinterLabel.BuildLabelFormat(labelstr, truckStr, pilstr, bookingstr, tarestr, storageLocationstr, rowstr, fbestr, ibestr, product1str, product2str, product3str)

@@ -181,7 +181,7 @@ Partial Public Class frmProcess
             BuildStationLabels()
             ' The antenna bits are read before StartReader is called, so they are in place when
             ' the reader starts.
-            _antennaEnabled = TicketCodes.StringToBits(SettingsModule.ConfigKeys.EnabledAntennas)
+            _antennaEnabled = GlobalFunctions.GetAntennaPositionsFromString(My.Settings.EnabledAntennas)
 
             StatusLabel.BackColor = Color.Red
             StatusLabel.ForeColor = Color.White

@@ -47,7 +47,7 @@ Partial Public Class frmProcess
                               ByVal nRow As Integer, ByVal nLeft As Integer)
         Try
             With sControl
-                .Name = "Control_" + sName
+                .Name = gcLabel_ID_Prefix + sName
                 .Font = New Drawing.Font(gControlFontName, 9, FontStyle.Regular)
                 .Left = nLeft + 5
                 ' Field rows are 20 px apart, so they do not line up with the 30 px caption rows.
@@ -121,7 +121,7 @@ Partial Public Class frmProcess
                         For nAntennaPort As Integer = 0 To 1
                             If _antennaEnabled(nAntennaPort) Then
                                 ' Array index 0 and 1 map to reader ports 1 and 2.
-                                _llrpControl.SetAntennaConfiguration(nAntennaPort + 1, SettingsModule.Settings.PowerDBM, 0)
+                                _llrpControl.SetAntennaConfiguration(nAntennaPort + 1, My.Settings.InventoryTxPower_dBm, 0)
                             End If
                         Next
 
@@ -155,11 +155,11 @@ Partial Public Class frmProcess
             End If
 
             _llrpControl.ClearAntennaConfiguration()
-            AppLogger.LogMsg(LogLevel.Info, "RP Power DBM [{0}]", SettingsModule.Settings.PowerDBM.ToString, " dbm")
+            AppLogger.LogMsg(LogLevel.Info, "RP Power DBM [{0}]", My.Settings.InventoryTxPower_dBm.ToString, " dbm")
 
             '..Set RP antenna ports as configured.
-            _llrpControl.SetAntennaConfiguration(1, SettingsModule.Settings.PowerDBM, 0)
-            _llrpControl.SetAntennaConfiguration(2, SettingsModule.Settings.PowerDBM, 0)
+            _llrpControl.SetAntennaConfiguration(1, My.Settings.InventoryTxPower_dBm, 0)
+            _llrpControl.SetAntennaConfiguration(2, My.Settings.InventoryTxPower_dBm, 0)
 
             '..Set up device event handlers.
             AddHandler _llrpControl.StatusChange, AddressOf HandleStatusChange

@@ -180,7 +180,7 @@ Partial Public Class frmProcess
                                                     ' title in the pending fields before
                                                     ' InitializeProcess. CheckIn goes straight to
                                                     ' ProcessOmegaRequest.
-                                                    Case LabelPrinting.ScanAction.AtLoad
+                                                    Case LabelPrinting.ScanAction.Remake
 
                                                         'control process (checkout)
                                                         Me.StatusLabel2.Text = My.Resources.PROCESS_TITLE_OUT_ROT
@@ -192,7 +192,7 @@ Partial Public Class frmProcess
                                                         Me._pendingAction = My.Resources.PROCESS_TITLE_OUT_ROT
                                                         Call Me.InitializeProcess(My.Resources.PROCESS_TITLE_OUT_ROT)
 
-                                                    Case LabelPrinting.ScanAction.Paint
+                                                    Case LabelPrinting.ScanAction.Rework
 
                                                         'control process (Paint)
                                                         Me.StatusLabel2.Text = My.Resources.PROCESS_TITLE_PAINT
@@ -204,7 +204,7 @@ Partial Public Class frmProcess
                                                         Me._pendingAction = My.Resources.PROCESS_TITLE_PAINT
                                                         Call Me.InitializeProcess(My.Resources.PROCESS_TITLE_PAINT)
 
-                                                    Case LabelPrinting.ScanAction.Shipping
+                                                    Case LabelPrinting.ScanAction.Reject
 
                                                         'control process (Shipping)
                                                         Me.StatusLabel2.Text = My.Resources.PROCESS_TITLE_SHIPPING
@@ -216,7 +216,7 @@ Partial Public Class frmProcess
                                                         Me._pendingAction = My.Resources.PROCESS_TITLE_SHIPPING
                                                         Call Me.InitializeProcess(My.Resources.PROCESS_TITLE_SHIPPING)
 
-                                                    Case LabelPrinting.ScanAction.CheckIn
+                                                    Case LabelPrinting.ScanAction.RegularScan
 
                                                         'control process (In)
                                                         Call Me.ProcessOmegaRequest(Me._currentTag, strTag)
@@ -306,7 +306,7 @@ Partial Public Class frmProcess
     ''' Each tick swaps the status label between LimeGreen with black text and DarkGreen with white
     ''' text. If it starts in any other color, the first tick sets LimeGreen.
     ''' </summary>
-    Private Sub ToggleIndicatorColor(ByVal sender As Object, ByVal e As EventArgs) Handles PulseTimer.Tick
+    Private Sub ToggleIndicatorColor(ByVal sender As Object, ByVal e As EventArgs) Handles PollTimer2.Tick
         Try
             If StatusLabel.BackColor = Color.LimeGreen Then
                 StatusLabel.BackColor = Color.DarkGreen
@@ -341,7 +341,7 @@ Partial Public Class frmProcess
             Me.StatusLabel2.Text = My.Resources.PROMPT_SCAN
 
             'always switch the scan action back to the unassigned value for a fresh start
-            LabelPrinting.CurrentAction = LabelPrinting.ScanAction.UnAssigned
+            LabelPrinting.CurrentAction = LabelPrinting.ScanAction.None
 
             ' At the loading station all three buttons are re-enabled before the button groups are
             ' shown. Other stations let ConfigureStationButtons decide.

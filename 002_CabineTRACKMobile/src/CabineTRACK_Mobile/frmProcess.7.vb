@@ -38,7 +38,7 @@ Partial Public Class frmProcess
         End Try
     End Sub
 
-    Private Sub RunInspectionMode(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles inspectionButton.Click
+    Private Sub RunInspectionMode(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FirstButton.Click
         ' Tag must hold a format string; {0} receives the report prefix, so "Station {0}" with
         ' prefix "QC1" gives "Station QC1 - Inspection".
         Me.Text = String.Format(Me.Tag.ToString(), LabelPrinting.ReportPrefix) & " - Inspection"
@@ -47,11 +47,11 @@ Partial Public Class frmProcess
         ClearInputControls()
 
         'button client
-        LabelPrinting.CurrentAction = LabelPrinting.ScanAction.Inspection
+        LabelPrinting.CurrentAction = LabelPrinting.ScanAction.Remake
         StatusLabel2.Text = "Scan tag for inspection..."
     End Sub
 
-    Private Sub RunReworkMode(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles secondButton.Click
+    Private Sub RunReworkMode(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ActionButton1.Click
         Me.Text = String.Format(Me.Tag.ToString(), LabelPrinting.ReportPrefix) & " - Rework"
 
         'clear old text and set process buttons
@@ -62,14 +62,14 @@ Partial Public Class frmProcess
         StatusLabel2.Text = "Scan tag for rework..."
     End Sub
 
-    Private Sub RunReleaseMode(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles thirdButton.Click
+    Private Sub RunReleaseMode(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ActionButton2.Click
         Me.Text = String.Format(Me.Tag.ToString(), LabelPrinting.ReportPrefix) & " - Release"
 
         'clear old text and set process buttons
         ClearInputControls()
 
         'button client
-        LabelPrinting.CurrentAction = LabelPrinting.ScanAction.Release
+        LabelPrinting.CurrentAction = LabelPrinting.ScanAction.Reject
         StatusLabel2.Text = "Scan tag for release..."
     End Sub
 
@@ -185,7 +185,7 @@ Partial Public Class frmProcess
         Return result
     End Function
 
-    Private Sub ShowReasonWhyDialog(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles fifthButton.Click
+    Private Sub ShowReasonWhyDialog(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ActionButton4.Click
         Dim abort As Boolean
         Dim loop_done As Boolean = False
         Dim formResult As DialogResult

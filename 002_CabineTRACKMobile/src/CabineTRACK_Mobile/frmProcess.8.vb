@@ -31,7 +31,7 @@ Namespace CabineTRACK_Mobile
 #Region " Methods - Process "
 
         ''' <summary>
-        ''' This logs a Sequence observation for the scanned tag at the current station. When the
+        ''' This logs a Visibility observation for the scanned tag at the current station. When the
         ''' station has a printer, it also tries to print and route the tag.
         ''' </summary>
         Private Sub ProcessTagRead(ByVal r As OMEGA128, ByVal tid As String)
@@ -39,13 +39,13 @@ Namespace CabineTRACK_Mobile
             Try
                 TagObs = New TagObservation(Now, CType(r, EPCEncoding), _
                                             LabelPrinting.CurrentStation.StationNum, tid, 0, 0, _
-                                            CType(TagObservation.ObservationType.Sequence, TagObservation.ObservationType))
+                                            CType(TagObservation.ObservationType.Visibility, TagObservation.ObservationType))
                 If _hostControl.LogTagObservation(TagObs) = True Then
                     StatusLabel2.Text = "Tag Observed"
                     _secondarySound.Play()
                     Application.DoEvents()
-                    AppLogger.LogMsg(LogLevel.Info, "{0}: {1} - {2}", Name, "Exception occured {0}", "Tag observed into " & LabelPrinting.CurrentStation.stn_prt.Trim())
-                    If LabelPrinting.CurrentStation.stn_prt.Trim() <> String.Empty Then
+                    AppLogger.LogMsg(LogLevel.Info, "{0}: {1} - {2}", Name, "Exception occured {0}", "Tag observed into " & LabelPrinting.CurrentStation.StationPrinter.Trim())
+                    If LabelPrinting.CurrentStation.StationPrinter.Trim() <> String.Empty Then
                         Dim nextStation As String = String.Empty
                         ' PrintLabel takes no station or record argument, so both shared
                         ' properties are set before it is called.
@@ -86,12 +86,12 @@ Namespace CabineTRACK_Mobile
         ''' This logs the pending rework, reject or remake action against _pendingTag2, using
         ''' _firstText as the tag id.
         ''' </summary>
-        Private Sub OnObservationButtonClick(ByVal sender As Object, ByVal e As EventArgs) Handles fourthButton.Click
+        Private Sub OnObservationButtonClick(ByVal sender As Object, ByVal e As EventArgs) Handles ActionButton3.Click
             Try
-                Dim obsType As TagObservation.ObservationType = TagObservation.ObservationType.Sequence
+                Dim obsType As TagObservation.ObservationType = TagObservation.ObservationType.Visibility
 
                 ' These are exact, case-sensitive matches. Any other value, including Nothing,
-                ' keeps the observation type Sequence.
+                ' keeps the observation type Visibility.
                 If _pendingAction = "Rework" Then
                     obsType = TagObservation.ObservationType.Rework
                 ElseIf _pendingAction = "Reject" Then
@@ -140,7 +140,7 @@ Namespace CabineTRACK_Mobile
                             ' direct children of the form are searched, not controls inside
                             ' panels.
                             If ctrl1.Name = "txt_" & x = True Then
-                                ctrl1.Text = LabelPrinting.GetRecordField(x, _dailyRecord)
+                                ctrl1.Text = New clsRFID_Daily.Cmds().GetValue(x, _dailyRecord)
                                 ' The width allows 15 pixels per character, so a 10-character
                                 ' value gives 150. An empty value gives a width of 0.
                                 ctrl1.Width = ctrl1.Text.Length * 15

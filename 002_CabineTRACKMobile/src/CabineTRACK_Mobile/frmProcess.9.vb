@@ -131,12 +131,12 @@ Private Sub ClearSearch(ByVal sender As Object, ByVal e As EventArgs) Handles Ac
    ResetScreen()
 End Sub
 
-Private Sub ResetFilter(ByVal sender As Object, ByVal e As EventArgs) Handles secondMenuItem.Click
+Private Sub ResetFilter(ByVal sender As Object, ByVal e As EventArgs) Handles ProcessMenuEntry.Click
    _filterText = String.Empty
    ResetScreen()
 End Sub
 
-Private Sub CloseForm(ByVal sender As Object, ByVal e As EventArgs) Handles CloseMenuItem.Click
+Private Sub CloseForm(ByVal sender As Object, ByVal e As EventArgs) Handles FirstMenuItem.Click
    Close()
 End Sub
 
@@ -153,10 +153,10 @@ Private Sub PrintRecord(ByVal sender As Object, ByVal e As EventArgs) Handles Ac
       ' ShowDialog is modal, so the form is disposed and ResetScreen runs only after the dialog
       ' closes.
       Using frm As New frmPrint()
-         AppLogger.LogMsg(LogLevel.TRACE, "Printing label {0}", LabelPrinting.CurrentStation.lbl_01)
+         AppLogger.LogMsg(LogLevel.TRACE, "Printing label {0}", LabelPrinting.CurrentStation.Label01)
          AppLogger.LogMsg(LogLevel.TRACE, "Printing for station {0}", LabelPrinting.CurrentStation.Name)
          frm.mStationRw = LabelPrinting.CurrentStation
-         frm.IPAddressBox.Text = LabelPrinting.CurrentStation.stn_prt
+         frm.IPAddressBox.Text = LabelPrinting.CurrentStation.StationPrinter
          frm.mDailyRecrd = _dailyRecord
          frm.ShowDialog()
       End Using

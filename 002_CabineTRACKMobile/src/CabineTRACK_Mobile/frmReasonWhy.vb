@@ -167,7 +167,7 @@ Public Class frmReasonWhy
                 ' Code zero is refused only when the current label printing action equals this
                 ' configured value. The form then stays open with focus back in the filter box,
                 ' and no row is stored.
-                If selectedWhyCodeRow.Why = "0"c And CInt(LabelPrinting.CurrentAction) = NumberTable.Literals(6064) Then
+                If selectedWhyCodeRow.Why = 0 And CInt(LabelPrinting.CurrentAction) = NumberTable.Literals(6064) Then
                     ' alert user that the why code is not selectable...
                     MsgBox(ToolConf.NotSelectableWhyCodeMSG0, MsgBoxStyle.OkOnly + MsgBoxStyle.Exclamation, ToolConf.NotSelectableWhyCodeTTLE)
                     Dim focused As Boolean = Me.FilterTextBox.Focus()

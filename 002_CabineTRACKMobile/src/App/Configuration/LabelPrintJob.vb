@@ -20,7 +20,7 @@ Friend Module LabelPrintJob
 
             If LabelPrinting.Printer.IsConnected Then
                 Try
-                    RenleTro.Logger.AppLogger.LogMsg(RenleTro.Logger.LogLevel.DetailInfo, "Displaying ""{0}"" ..", LabelPrinting.CurrentStation.lbl_01)
+                    RenleTro.Logger.AppLogger.LogMsg(RenleTro.Logger.LogLevel.DetailInfo, "Displaying ""{0}"" ..", LabelPrinting.CurrentStation.Label01)
                     ' Loads the station's display list before the twelve reads below, which take
                     ' alPrintList positions 0 to 11. A failure in any read falls to the inner
                     ' Catch.
@@ -29,18 +29,18 @@ Friend Module LabelPrintJob
                     RenleTro.Logger.AppLogger.LogMsg(RenleTro.Logger.LogLevel.DetailInfo, "Preparing Label Text (from rec {0}) ..", CurrentRecord.ListNum)
                     ' Each value is cut to 19 characters. A 25-character seal number keeps its
                     ' first 19, and shorter values pass unchanged.
-                    Dim pt_lbl_start As String = pt_lbl_Substr(LabelPrinting.ReadRecordValue(LabelPrinting.Printer.alPrintList(0).ToString(), CurrentRecord), 19)
-                    Dim pt_lbl_02_tollfree As String = pt_lbl_Substr(LabelPrinting.ReadRecordValue(LabelPrinting.Printer.alPrintList(1).ToString(), CurrentRecord), 19)
-                    Dim pt_lbl_03_grainsample1 As String = pt_lbl_Substr(LabelPrinting.ReadRecordValue(LabelPrinting.Printer.alPrintList(2).ToString(), CurrentRecord), 19)
-                    Dim pt_lbl_04_grainsample2 As String = pt_lbl_Substr(LabelPrinting.ReadRecordValue(LabelPrinting.Printer.alPrintList(3).ToString(), CurrentRecord), 19)
-                    Dim pt_lbl_05_sealnumber As String = pt_lbl_Substr(LabelPrinting.ReadRecordValue(LabelPrinting.Printer.alPrintList(4).ToString(), CurrentRecord), 19)
-                    Dim pt_lbl_06_railcarnumber As String = pt_lbl_Substr(LabelPrinting.ReadRecordValue(LabelPrinting.Printer.alPrintList(5).ToString(), CurrentRecord), 19)
-                    Dim pt_lbl_07_railcartype As String = pt_lbl_Substr(LabelPrinting.ReadRecordValue(LabelPrinting.Printer.alPrintList(6).ToString(), CurrentRecord), 19)
-                    Dim pt_lbl_08_volume As String = pt_lbl_Substr(LabelPrinting.ReadRecordValue(LabelPrinting.Printer.alPrintList(7).ToString(), CurrentRecord), 19)
-                    Dim pt_lbl_09_product As String = pt_lbl_Substr(LabelPrinting.ReadRecordValue(LabelPrinting.Printer.alPrintList(8).ToString(), CurrentRecord), 19)
-                    Dim pt_lbl_10_origin As String = pt_lbl_Substr(LabelPrinting.ReadRecordValue(LabelPrinting.Printer.alPrintList(9).ToString(), CurrentRecord), 19)
-                    Dim pt_lbl_11_destination As String = pt_lbl_Substr(LabelPrinting.ReadRecordValue(LabelPrinting.Printer.alPrintList(10).ToString(), CurrentRecord), 19)
-                    Dim pt_lbl_12_visualinspector As String = pt_lbl_Substr(LabelPrinting.ReadRecordValue(LabelPrinting.Printer.alPrintList(11).ToString(), CurrentRecord), 19)
+                    Dim pt_lbl_start As String = pt_lbl_Substr(New CabineTRACK_Mobile.clsRFID_Daily.Cmds().GetValue(LabelPrinting.Printer.alPrintList(0).ToString(), CurrentRecord), 19)
+                    Dim pt_lbl_02_tollfree As String = pt_lbl_Substr(New CabineTRACK_Mobile.clsRFID_Daily.Cmds().GetValue(LabelPrinting.Printer.alPrintList(1).ToString(), CurrentRecord), 19)
+                    Dim pt_lbl_03_grainsample1 As String = pt_lbl_Substr(New CabineTRACK_Mobile.clsRFID_Daily.Cmds().GetValue(LabelPrinting.Printer.alPrintList(2).ToString(), CurrentRecord), 19)
+                    Dim pt_lbl_04_grainsample2 As String = pt_lbl_Substr(New CabineTRACK_Mobile.clsRFID_Daily.Cmds().GetValue(LabelPrinting.Printer.alPrintList(3).ToString(), CurrentRecord), 19)
+                    Dim pt_lbl_05_sealnumber As String = pt_lbl_Substr(New CabineTRACK_Mobile.clsRFID_Daily.Cmds().GetValue(LabelPrinting.Printer.alPrintList(4).ToString(), CurrentRecord), 19)
+                    Dim pt_lbl_06_railcarnumber As String = pt_lbl_Substr(New CabineTRACK_Mobile.clsRFID_Daily.Cmds().GetValue(LabelPrinting.Printer.alPrintList(5).ToString(), CurrentRecord), 19)
+                    Dim pt_lbl_07_railcartype As String = pt_lbl_Substr(New CabineTRACK_Mobile.clsRFID_Daily.Cmds().GetValue(LabelPrinting.Printer.alPrintList(6).ToString(), CurrentRecord), 19)
+                    Dim pt_lbl_08_volume As String = pt_lbl_Substr(New CabineTRACK_Mobile.clsRFID_Daily.Cmds().GetValue(LabelPrinting.Printer.alPrintList(7).ToString(), CurrentRecord), 19)
+                    Dim pt_lbl_09_product As String = pt_lbl_Substr(New CabineTRACK_Mobile.clsRFID_Daily.Cmds().GetValue(LabelPrinting.Printer.alPrintList(8).ToString(), CurrentRecord), 19)
+                    Dim pt_lbl_10_origin As String = pt_lbl_Substr(New CabineTRACK_Mobile.clsRFID_Daily.Cmds().GetValue(LabelPrinting.Printer.alPrintList(9).ToString(), CurrentRecord), 19)
+                    Dim pt_lbl_11_destination As String = pt_lbl_Substr(New CabineTRACK_Mobile.clsRFID_Daily.Cmds().GetValue(LabelPrinting.Printer.alPrintList(10).ToString(), CurrentRecord), 19)
+                    Dim pt_lbl_12_visualinspector As String = pt_lbl_Substr(New CabineTRACK_Mobile.clsRFID_Daily.Cmds().GetValue(LabelPrinting.Printer.alPrintList(11).ToString(), CurrentRecord), 19)
 
                     ' Arguments go in list-position order 0 to 11, so reordering them moves values
                     ' to other fields on the label.

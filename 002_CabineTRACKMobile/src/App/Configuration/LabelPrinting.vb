@@ -78,7 +78,7 @@ Module LabelPrinting
         Static cachedPath As String
         ' If the host returns Nothing, nothing is cached and the next call asks the host again.
         If cachedPath Is Nothing Then
-            cachedPath = AppHost.Application2.Info.DirectoryPath
+            cachedPath = My.Application.Info.DirectoryPath
         End If
         Return cachedPath
     End Function
@@ -111,103 +111,103 @@ Module LabelPrinting
                 ' A null slot is replaced on the station object itself, so after this call the
                 ' caller's station holds String.Empty for it, not Nothing. With every slot
                 ' present, slot n sits at index n - 1. For example, slot 05 is at index 4.
-                If String.IsNullOrEmpty(.DisplayList_01) Then
-                    .DisplayList_01 = String.Empty
+                If String.IsNullOrEmpty(.DisplayLine01) Then
+                    .DisplayLine01 = String.Empty
                 End If
-                Dim index01 As Integer = DisplayItems.Add(.DisplayList_01)
+                Dim index01 As Integer = DisplayItems.Add(.DisplayLine01)
 
 
-                If String.IsNullOrEmpty(.DisplayList_02) Then
-                    .DisplayList_02 = String.Empty
+                If String.IsNullOrEmpty(.DisplayLine02) Then
+                    .DisplayLine02 = String.Empty
                 End If
-                Dim index02 As Integer = DisplayItems.Add(.DisplayList_02)
-                If String.IsNullOrEmpty(.DisplayList_03) Then
-                    .DisplayList_03 = String.Empty
+                Dim index02 As Integer = DisplayItems.Add(.DisplayLine02)
+                If String.IsNullOrEmpty(.DisplayLine03) Then
+                    .DisplayLine03 = String.Empty
                 End If
-                Dim index03 As Integer = DisplayItems.Add(.DisplayList_03)
+                Dim index03 As Integer = DisplayItems.Add(.DisplayLine03)
 
-                If String.IsNullOrEmpty(.DisplayList_04) Then
-                    .DisplayList_04 = String.Empty
+                If String.IsNullOrEmpty(.DisplayLine04) Then
+                    .DisplayLine04 = String.Empty
                 End If
-                Dim index04 As Integer = DisplayItems.Add(.DisplayList_04)
-                If String.IsNullOrEmpty(.DisplayList_05) Then
-                    .DisplayList_05 = String.Empty
+                Dim index04 As Integer = DisplayItems.Add(.DisplayLine04)
+                If String.IsNullOrEmpty(.DisplayLine05) Then
+                    .DisplayLine05 = String.Empty
                 End If
-                Dim index05 As Integer = DisplayItems.Add(.DisplayList_05)
-
-
-                If String.IsNullOrEmpty(.DisplayList_06) Then
-                    .DisplayList_06 = String.Empty
-                End If
-                Dim index06 As Integer = DisplayItems.Add(.DisplayList_06)
-                If String.IsNullOrEmpty(.DisplayList_07) Then
-                    .DisplayList_07 = String.Empty
-                End If
-                Dim index07 As Integer = DisplayItems.Add(.DisplayList_07)
-                If String.IsNullOrEmpty(.DisplayList_08) Then
-                    .DisplayList_08 = String.Empty
-                End If
-                Dim index08 As Integer = DisplayItems.Add(.DisplayList_08)
+                Dim index05 As Integer = DisplayItems.Add(.DisplayLine05)
 
 
-                If String.IsNullOrEmpty(.DisplayList_09) Then
-                    .DisplayList_09 = String.Empty
+                If String.IsNullOrEmpty(.DisplayLine06) Then
+                    .DisplayLine06 = String.Empty
                 End If
-                Dim index09 As Integer = DisplayItems.Add(.DisplayList_09)
-                If String.IsNullOrEmpty(.DisplayList_10) Then
-                    .DisplayList_10 = String.Empty
+                Dim index06 As Integer = DisplayItems.Add(.DisplayLine06)
+                If String.IsNullOrEmpty(.DisplayLine07) Then
+                    .DisplayLine07 = String.Empty
                 End If
-                Dim index10 As Integer = DisplayItems.Add(.DisplayList_10)
-                If String.IsNullOrEmpty(.DisplayList_11) Then
-                    .DisplayList_11 = String.Empty
+                Dim index07 As Integer = DisplayItems.Add(.DisplayLine07)
+                If String.IsNullOrEmpty(.DisplayLine08) Then
+                    .DisplayLine08 = String.Empty
                 End If
-                Dim index11 As Integer = DisplayItems.Add(.DisplayList_11)
+                Dim index08 As Integer = DisplayItems.Add(.DisplayLine08)
 
-                If String.IsNullOrEmpty(.DisplayList_12) Then
-                    .DisplayList_12 = String.Empty
+
+                If String.IsNullOrEmpty(.DisplayLine09) Then
+                    .DisplayLine09 = String.Empty
                 End If
-                Dim index12 As Integer = DisplayItems.Add(.DisplayList_12)
+                Dim index09 As Integer = DisplayItems.Add(.DisplayLine09)
+                If String.IsNullOrEmpty(.DisplayLine10) Then
+                    .DisplayLine10 = String.Empty
+                End If
+                Dim index10 As Integer = DisplayItems.Add(.DisplayLine10)
+                If String.IsNullOrEmpty(.DisplayLine11) Then
+                    .DisplayLine11 = String.Empty
+                End If
+                Dim index11 As Integer = DisplayItems.Add(.DisplayLine11)
+
+                If String.IsNullOrEmpty(.DisplayLine12) Then
+                    .DisplayLine12 = String.Empty
+                End If
+                Dim index12 As Integer = DisplayItems.Add(.DisplayLine12)
 
                 ' Unlike every other slot, slot 13 is added only when it has text, and an empty
                 ' slot 13 is not normalized on the station. When it is empty, the list holds 19
                 ' items and slots 14 to 20 sit at indexes 12 to 18 instead of 13 to 19.
-                If Not String.IsNullOrEmpty(.DisplayList_13) Then
-                    Dim index13 As Integer = DisplayItems.Add(.DisplayList_13)
+                If Not String.IsNullOrEmpty(.DisplayLine13) Then
+                    Dim index13 As Integer = DisplayItems.Add(.DisplayLine13)
                 End If
 
-                If String.IsNullOrEmpty(.DisplayList_14) Then
-                    .DisplayList_14 = String.Empty
+                If String.IsNullOrEmpty(.DisplayLine14) Then
+                    .DisplayLine14 = String.Empty
                 End If
-                Dim index14 As Integer = DisplayItems.Add(.DisplayList_14)
-                If String.IsNullOrEmpty(.DisplayList_15) Then
-                    .DisplayList_15 = String.Empty
+                Dim index14 As Integer = DisplayItems.Add(.DisplayLine14)
+                If String.IsNullOrEmpty(.DisplayLine15) Then
+                    .DisplayLine15 = String.Empty
                 End If
-                Dim index15 As Integer = DisplayItems.Add(.DisplayList_15)
+                Dim index15 As Integer = DisplayItems.Add(.DisplayLine15)
 
 
 
-                If String.IsNullOrEmpty(.DisplayList_16) Then
-                    .DisplayList_16 = String.Empty
+                If String.IsNullOrEmpty(.DisplayLine16) Then
+                    .DisplayLine16 = String.Empty
                 End If
-                Dim index16 As Integer = DisplayItems.Add(.DisplayList_16)
-                If String.IsNullOrEmpty(.DisplayList_17) Then
-                    .DisplayList_17 = String.Empty
+                Dim index16 As Integer = DisplayItems.Add(.DisplayLine16)
+                If String.IsNullOrEmpty(.DisplayLine17) Then
+                    .DisplayLine17 = String.Empty
                 End If
-                Dim index17 As Integer = DisplayItems.Add(.DisplayList_17)
-                If String.IsNullOrEmpty(.DisplayList_18) Then
-                    .DisplayList_18 = String.Empty
+                Dim index17 As Integer = DisplayItems.Add(.DisplayLine17)
+                If String.IsNullOrEmpty(.DisplayLine18) Then
+                    .DisplayLine18 = String.Empty
                 End If
-                Dim index18 As Integer = DisplayItems.Add(.DisplayList_18)
+                Dim index18 As Integer = DisplayItems.Add(.DisplayLine18)
 
 
-                If String.IsNullOrEmpty(.DisplayList_19) Then
-                    .DisplayList_19 = String.Empty
+                If String.IsNullOrEmpty(.DisplayLine19) Then
+                    .DisplayLine19 = String.Empty
                 End If
-                Dim index19 As Integer = DisplayItems.Add(.DisplayList_19)
-                If String.IsNullOrEmpty(.DisplayList_20) Then
-                    .DisplayList_20 = String.Empty
+                Dim index19 As Integer = DisplayItems.Add(.DisplayLine19)
+                If String.IsNullOrEmpty(.DisplayLine20) Then
+                    .DisplayLine20 = String.Empty
                 End If
-                Dim index20 As Integer = DisplayItems.Add(.DisplayList_20)
+                Dim index20 As Integer = DisplayItems.Add(.DisplayLine20)
 
             End With
         Catch ex As Exception

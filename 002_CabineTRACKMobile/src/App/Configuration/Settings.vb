@@ -46,10 +46,10 @@ Namespace App.Configuration
             m_Comment = StringTable.GetString(671)
             m_Channel = NumberTable.Literals(180)
             m_Namespace = MyClass.GetType().Namespace
-            m_DataDirectory = AppHost.Application2.PersistentAppDataDirectory
+            m_DataDirectory = My.Application.PersistentAppDataDirectory
             ' The file name is the assembly name plus a fixed suffix, placed in the persistent
             ' data directory.
-            m_FilePath = IO.Path.Combine(m_DataDirectory, AppHost.Application2.Info.AssemblyName & StringTable.GetString(698))
+            m_FilePath = IO.Path.Combine(m_DataDirectory, My.Application.Info.AssemblyName & StringTable.GetString(698))
         End Sub
         Public Shared ReadOnly Property Instance() As AppSettings
             Get

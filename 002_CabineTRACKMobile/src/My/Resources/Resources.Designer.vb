@@ -50,5 +50,104 @@ Namespace My.Resources
                 Return CType(obj,Byte())
             End Get
         End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Scan a tag....
+        '''</summary>
+        Friend ReadOnly Property PROMPT_SCAN() As String
+            Get
+                Return ResourceManager.GetString("PROMPT_SCAN", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to More than one tag read.
+        '''</summary>
+        Friend ReadOnly Property PROMPT_MULTI_TAG_READ() As String
+            Get
+                Return ResourceManager.GetString("PROMPT_MULTI_TAG_READ", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to {0} tags answered. Hold the reader to one tag only..
+        '''</summary>
+        Friend ReadOnly Property PROMPT_MULTI_TAG_WARNING_MSG() As String
+            Get
+                Return ResourceManager.GetString("PROMPT_MULTI_TAG_WARNING_MSG", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Tag read, getting its record....
+        '''</summary>
+        Friend ReadOnly Property PROMPT_OMEGA_TAG() As String
+            Get
+                Return ResourceManager.GetString("PROMPT_OMEGA_TAG", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Tag {0} has no tag id in its record..
+        '''</summary>
+        Friend ReadOnly Property PROMPT_OMEGA_TAG_ERROR() As String
+            Get
+                Return ResourceManager.GetString("PROMPT_OMEGA_TAG_ERROR", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Tag {0} does not match its record..
+        '''</summary>
+        Friend ReadOnly Property PROMPT_TAG_MISMATCH() As String
+            Get
+                Return ResourceManager.GetString("PROMPT_TAG_MISMATCH", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to No record found for {0}..
+        '''</summary>
+        Friend ReadOnly Property PROMPT_MSG_DATA_NOT_RETRIEVED() As String
+            Get
+                Return ResourceManager.GetString("PROMPT_MSG_DATA_NOT_RETRIEVED", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Not a valid OMEGA tag..
+        '''</summary>
+        Friend ReadOnly Property PROMPT_TAG_NOT_VALID() As String
+            Get
+                Return ResourceManager.GetString("PROMPT_TAG_NOT_VALID", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Remake.
+        '''</summary>
+        Friend ReadOnly Property PROCESS_TITLE_OUT_ROT() As String
+            Get
+                Return ResourceManager.GetString("PROCESS_TITLE_OUT_ROT", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Rework.
+        '''</summary>
+        Friend ReadOnly Property PROCESS_TITLE_PAINT() As String
+            Get
+                Return ResourceManager.GetString("PROCESS_TITLE_PAINT", resourceCulture)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized string similar to Reject.
+        '''</summary>
+        Friend ReadOnly Property PROCESS_TITLE_SHIPPING() As String
+            Get
+                Return ResourceManager.GetString("PROCESS_TITLE_SHIPPING", resourceCulture)
+            End Get
+        End Property
     End Module
 End Namespace
