@@ -201,7 +201,7 @@ Imports RenleTro.RFID.EPCglobal.TDS
             Case "I"c : Me.ObsType = ObservationType.Initialize
             Case "V"c : Me.ObsType = ObservationType.Visibility
             Case "M"c : Me.ObsType = ObservationType.Remake
-            Case "W"c : Me.ObsType = ObservationType.Rework
+            Case "R"c : Me.ObsType = ObservationType.Rework
             Case "J"c : Me.ObsType = ObservationType.Reject
             Case "K"c : Me.ObsType = ObservationType.Kill
             Case Else

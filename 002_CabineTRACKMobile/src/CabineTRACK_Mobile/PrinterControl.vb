@@ -312,6 +312,8 @@ Public Class PrinterControl : Inherits RenleTro.Threading.ThreadManager
                         End If
                     End If
                 End If
+                ' Sleep until an event is queued, shutdown is asked for or the poll interval passes.
+                Threading.WaitHandle.WaitAny(awaiter, mPollInterval, False)
 
             Catch ex As Exception
                 ' The exception does not end the thread. The loop goes on and tries again on the
