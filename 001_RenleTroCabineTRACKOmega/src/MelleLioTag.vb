@@ -19,10 +19,12 @@ Namespace MelleLio
 
         Public Const UriPrefix As String = "urn:mellelio:tag:"
 
-        ''' <summary>The family's AFI; the filter value takes its low three bits.</summary>
-        Public Const AFI_BaseCode As Byte = &HB0
+        ''' <summary>The filter value takes the AFI's low three bits, above the family's base code.</summary>
+        Public Const AFI_BaseCode As Byte = &H0
         Public Const AFI_FilterValueBitmask As Byte = &H7
-        Public Const AFI As Byte = AFI_BaseCode
+        ''' <summary>The highest AFI that the family's tag data carries (filter 2); the AFIs run from
+        ''' AFI_BaseCode to this one.</summary>
+        Public Const AFI As Byte = AFI_BaseCode Or 2
 
         Public Const CNE_Reserved_1 As EPCField = EPCField.Reserved
         Public Const CNE_Reserved_1_SingleItem_StartBit As Integer = 0
