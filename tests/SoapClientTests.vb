@@ -37,6 +37,7 @@ Public Class SoapClientTests
                 context.Response.StatusCode = status
                 context.Response.ContentType = "text/xml; charset=utf-8"
                 context.Response.ContentLength64 = reply.Length
+                context.Response.KeepAlive = False
                 context.Response.OutputStream.Write(reply, 0, reply.Length)
                 context.Response.Close()
                 listener.Stop()

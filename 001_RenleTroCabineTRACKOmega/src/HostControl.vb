@@ -72,7 +72,7 @@ Public Class HostControl
         End Sub
         Public ReadOnly Property IsError() As Boolean
             Get
-                ' Only codes greater than NoError count as errors.
+                ' Only codes greater than Success count as errors.
                 Return (ErrCode > CabineTRACKData.ErrorCode.Success)
             End Get
         End Property
@@ -928,7 +928,7 @@ Public Class HostControl
                     ReplyCode = m_Comm.SendTagObservation(m_AuthReplyCode.AuthToken, TagObs)
                 End If
             ElseIf ReplyCode.ErrCode = CabineTRACKData.ErrorCode.NotAuthorized Then
-                ' StationUnauthorized is retried once with the same token and without
+                ' NotAuthorized is retried once with the same token and without
                 ' re-authenticating.
                 ReplyCode = m_Comm.SendTagObservation(m_AuthReplyCode.AuthToken, TagObs)
             End If
@@ -936,7 +936,7 @@ Public Class HostControl
             ReplyCode = New AuthenticationReply(CabineTRACKData.ErrorCode.GeneralError, StringPool.GetString(5183))
         End Try
 
-        ' InvalidSerialNumber counts as sent, so the caller dequeues that observation. It will
+        ' InvalidActivationKey (a refused serial number) counts as sent, so the caller dequeues that observation. It will
         ' not block the head of the queue on every pass.
         If ReplyCode.IsError AndAlso _
         (ReplyCode.ErrCode <> CabineTRACKData.ErrorCode.InvalidActivationKey) Then

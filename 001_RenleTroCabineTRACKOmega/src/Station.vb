@@ -97,9 +97,8 @@ Public Class Station
     <Xml.Serialization.XmlElement(Order:=0)> Public CurrentTime As Date
     Public ReadOnly Property IsError() As Boolean
         Get
-            ' Depends on the numeric order of the ErrorCode values: only codes ranked above alert
-            ' count, and ToString uses the same test. Codes from Normal up to alert make both this
-            ' and IsTxError false.
+            ' Depends on the numeric order of the ErrorCode values: only codes ranked above Success
+            ' count, and ToString uses the same test. Success makes both this and IsTxError false.
             Return (ErrCode > CabineTRACKData.ErrorCode.Success)
         End Get
     End Property
@@ -110,8 +109,7 @@ Public Class Station
     End Property
 
     ''' <summary>
-    ''' A new record starts as unknown. Whether that counts as IsError or IsTxError depends on where
-    ''' unknown sits relative to alert and Normal.
+    ''' A new record starts as Unkown, which ranks above Success and so counts as IsError.
     ''' </summary>
     <Xml.Serialization.XmlElement(Order:=1)> Public ErrCode As CabineTRACKData.ErrorCode = CabineTRACKData.ErrorCode.Unkown
     ''' <summary>
