@@ -62,5 +62,8 @@ Public Class TagTests
         words = tag.GetEPCData()
         words(0) = 1                                    ' reserved field not zero
         Assert.False(DirectCast(OMEGA128Factory.Instance.Create(tag.ProtocolControl, words), OMEGA128).IsValid())
+        Assert.Throws(Of EPCFieldOutOfRangeException)(Sub() tag.Reserved_1 = 1)
+        tag.Reserved_1 = 0
+        Assert.True(tag.IsValid())
     End Sub
 End Class
