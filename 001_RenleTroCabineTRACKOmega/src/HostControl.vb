@@ -936,8 +936,8 @@ Public Class HostControl
             ReplyCode = New AuthenticationReply(CabineTRACKData.ErrorCode.GeneralError, StringPool.GetString(5183))
         End Try
 
-        ' InvalidActivationKey (a refused serial number) counts as sent, so the caller dequeues that observation. It will
-        ' not block the head of the queue on every pass.
+        ' InvalidActivationKey (a refused serial number) counts as sent, so the caller dequeues that
+        ' observation. It will not block the head of the queue on every pass.
         If ReplyCode.IsError AndAlso _
         (ReplyCode.ErrCode <> CabineTRACKData.ErrorCode.InvalidActivationKey) Then
             Return False
