@@ -1,8 +1,6 @@
 ' Stand-in for the maker's LLRP reader control (RenleTro.RFID.Motorola.LLRP, not served by any
 ' registry). A reader device can't be had here: the worker thread only tries a TCP connection to
 ' the reader's LLRP port on the given host and reports whether it got one; it reads no tags.
-Imports System.Net.Sockets
-
 Namespace RenleTro.RFID.Motorola.LLRP
     Public Class LLRPControl
         Inherits RenleTro.Threading.ThreadManager
@@ -32,7 +30,7 @@ Namespace RenleTro.RFID.Motorola.LLRP
 
         Private ReadOnly mHost As String
         Private ReadOnly mAntennaPower As New Dictionary(Of Integer, Double)
-        Private mConnected As Boolean
+        Private mConnection As RenleTro.Communications.EthernetConnection
         Private mReading As Boolean
 
         Public Sub New(ByVal Host As String)
@@ -47,7 +45,7 @@ Namespace RenleTro.RFID.Motorola.LLRP
 
         Public ReadOnly Property IsConnected() As Boolean
             Get
-                Return mConnected
+                Return mConnection IsNot Nothing AndAlso mConnection.IsConnected
             End Get
         End Property
 
@@ -70,18 +68,12 @@ Namespace RenleTro.RFID.Motorola.LLRP
         End Sub
 
         Protected Overrides Sub ThreadMain()
-            Using client As New TcpClient()
-                Try
-                    Dim pending As IAsyncResult = client.BeginConnect(mHost, LLRPPort, Nothing, Nothing)
-                    mConnected = pending.AsyncWaitHandle.WaitOne(3000) AndAlso client.Connected
-                Catch ex As Exception
-                    mConnected = False
-                End Try
-                RaiseEvent ConnectionStatusChanged(mConnected)
-                RaiseEvent StatusChange(Me, If(mConnected, CtrlState.Idle, CtrlState.Faulted))
-                ShutdownEvent.WaitOne()
-            End Using
-            mConnected = False
+            mConnection = New RenleTro.Communications.EthernetConnection(mHost, LLRPPort)
+            Dim connected As Boolean = mConnection.Connect()
+            RaiseEvent ConnectionStatusChanged(connected)
+            RaiseEvent StatusChange(Me, If(connected, CtrlState.Idle, CtrlState.Faulted))
+            ShutdownEvent.WaitOne()
+            mConnection.Dispose()
             RaiseEvent StatusChange(Me, CtrlState.Stopped)
         End Sub
     End Class
