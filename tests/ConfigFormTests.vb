@@ -1,15 +1,8 @@
 Imports CabineTRACK_Mobile
 Imports AppSettings = My.AppSettings
 
-<Collection("Settings")>
 Public Class ConfigFormTests
-    Implements IDisposable
-
-    Private ReadOnly mSettings As New SettingsTests()
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        mSettings.Dispose()
-    End Sub
+    Inherits SettingsBackup
 
     <Fact>
     Public Sub ShowsSettingsRefusesBadEntriesAndStoresAValidClose()

@@ -138,7 +138,7 @@ Public Class PrintingTests
     <Fact>
     Public Sub ConfigFormCalibrateReachesThePrinter()
         LabelPrinting.Printer = ConnectedPrinter("127.0.0.1")
-        Using settings As New SettingsTests(), form As New frmConfig()
+        Using settings As New SettingsBackup(), form As New frmConfig()
             form.Show()
             form.CalibrateButton.PerformClick()
             Assert.True(mPrinter.WaitFor("~jc"))

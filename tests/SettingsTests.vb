@@ -1,7 +1,8 @@
 Imports CabineTRACK_Mobile
 Imports AppSettings = My.AppSettings
 
-Public Class SettingsTests
+''' <summary>Keeps the settings file as it was before a test and puts it back after.</summary>
+Public Class SettingsBackup
     Implements IDisposable
 
     Private ReadOnly mSaved As String
@@ -20,6 +21,10 @@ Public Class SettingsTests
         End If
         AppSettings.Default.Load()
     End Sub
+End Class
+
+Public Class SettingsTests
+    Inherits SettingsBackup
 
     <Fact>
     Public Sub SettingsSaveAndLoadEveryValue()
