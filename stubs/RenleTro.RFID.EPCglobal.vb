@@ -41,7 +41,6 @@ Namespace RenleTro.RFID.EPCglobal.TDS
     Public NotInheritable Class Functions
         Public Const PCWord As Integer = 0
         Public Const WordTag0 As Integer = 1
-        Public Const WordsPerEPC96 As Integer = 7
 
         Private Sub New()
         End Sub

@@ -31,10 +31,14 @@ Public Class RecordTests
         Assert.Equal(9, station.StationNum)
         Assert.Equal("wood", station.Label05)
 
-        Dim daily As DailyRecord = RoundTrip(New DailyRecord() With {.Bar_Code = "1234567", .LineNum = 3, .Length = 12.5, .Scan_Date = #5/6/2026#, .comp_type = "D"c, .tag_id = "E2"})
+        Dim daily As DailyRecord = RoundTrip(New DailyRecord() With {.Bar_Code = "1234567", .LineNum = 3, .Length = 12.5, .Scan_Date = #5/6/2026#, .Scan_Time = "7:13:45 PM", .comp_type = "D"c, .tag_id = "E2"})
         Assert.Equal("1234567", daily.Bar_Code)
         Assert.Equal(12.5, daily.Length)
         Assert.Equal(#5/6/2026#, daily.Scan_Date)
+        Assert.Equal(#5/6/2026 7:13:45 PM#, daily.ScanTimestamp)
+        Assert.Equal(19 * 3600 + 13 * 60 + 45, daily.ScanTimeAsInt)
+        daily.Scan_Time = "08:30:00"
+        Assert.Equal(#5/6/2026 8:30:00 AM#, daily.ScanTimestamp)
         Assert.Equal("D"c, daily.comp_type)
 
         Dim reasons As New WhyReworkResult(CabineTRACKData.ErrorCode.Success, "")

@@ -38,6 +38,10 @@ Public Class SettingsTests
 
         Dim loaded As New AppSettings()
         Assert.True(loaded.Load())
+        ' The file is named after the running program, in its folder under the persistent store.
+        Dim name As String = AppDomain.CurrentDomain.FriendlyName.Split("."c)(0)
+        Assert.Equal(IO.Path.Combine("\Application", name, name & ".config"), loaded.Path)
+        Assert.Equal(IO.Path.Combine("\Application Data", name), RenleTro.CabineTRACK.Omega.My.AppBase.Default.AppDataDirectory)
         Assert.Equal("KEY-1", loaded.LicenseKey)
         Assert.Equal("-X", loaded.EnabledAntennas)
         Assert.Equal(21.5, loaded.InventoryTxPower_dBm)

@@ -20,12 +20,21 @@ Public Class TagTests
         Assert.True(tag.Equals(OMEGA128.TryConvertTagHexToOMEGA128(tag.GetHexStringFull())))
         Dim fromWords As NonEPCTag = OMEGA128Factory.Instance.Create(tag.ProtocolControl, tag.GetEPCData())
         Assert.True(tag.Equals(TryCast(fromWords, OMEGA128)))
+
+        Assert.Equal("OMEGA-128:2.ABC12345678", tag.GetEncodingString())
+        Assert.True(tag.Equals(OMEGA128.ParseTagEncodingURI(tag.GetEncodingString())))
+        Assert.True(tag.Equals(OMEGA128.TryConvertTagDataToOMEGA128(tag.ProtocolControl, tag.GetEPCData())))
+        Dim full As UShort() = New UShort() {tag.ProtocolControl}.Concat(tag.GetEPCData()).ToArray()
+        Assert.True(tag.Equals(OMEGA128.TryConvertTagDataToOMEGA128(full)))
+        Assert.Null(OMEGA128.TryConvertTagDataToOMEGA128(full.Take(7).ToArray()))
     End Sub
 
     <Theory>
     <InlineData("ABC1234567")>
     <InlineData("ABC123456789012")>
     <InlineData("abc12345678")>
+    <InlineData("ABC12345678x")>
+    <InlineData("ABCDEFGHIJKé")>
     <InlineData("")>
     Public Sub BadSerialIsRefused(ByVal serial As String)
         Assert.Throws(Of EPCFieldInvalidException)(Function() New OMEGA128(OMEGA128.FilterValues.SingleItem, serial))
@@ -47,6 +56,8 @@ Public Class TagTests
         Dim reserved As UShort = OMEGA128.FilterValueToGen2PC(OMEGA128.FilterValues._Reserved_3)
         Assert.Throws(Of ArgumentException)(Function() OMEGA128Factory.Instance.Create(reserved, words))
         Assert.False(OMEGA128Factory.Instance.IsValidAFI(&H5))
+        ' Nor is an AFI of another family whose low bits are a filter.
+        Assert.False(OMEGA128.IsValidGen2PC(Functions.EncodeProtocolControl(8, True, &H42)))
         ' A PC without the toggle bit, or with another length, is not an OMEGA-128 PC.
         Assert.Null(OMEGA128Factory.Instance.Create(CUShort(tag.ProtocolControl And Not &H100US), words))
         Assert.False(OMEGA128.IsValidGen2PC(Functions.EncodeProtocolControl(6, True, OMEGA128.FilterValueToAFI(OMEGA128.FilterValues.SingleItem))))

@@ -317,6 +317,7 @@ Public Class HostControl
         m_ReportedStationStatus.IsRunning = IsRunning
         m_ReportedStationStatus.ReaderOnLine = ReaderOnLine
         m_ForceNeedStatusUpdateEvent.Set()
+        Return True
     End Function
     ''' <summary>
     ''' Queue a tag observation. Does not ensure the observation gets sent
@@ -329,6 +330,7 @@ Public Class HostControl
     Public Function QueueTagObservation(ByVal TagObs As TagObservation) As Boolean
         ' The full check and the enqueue are separate steps. The enqueue itself still waits
         ' with a timeout.
+        If TagObs Is Nothing Then Return False
         If Not m_TagObservationQueue.IsFull Then
             ' The queue holds the result of Clone, not the caller's object.
             m_TagObservationQueue.Enqueue(TagObs.Clone, ConstantPool.GetInt32(1364))
@@ -385,12 +387,13 @@ Public Class HostControl
             If Not CtrlEvent.IsError Then
                 DailyRec = CType(CtrlEvent.Data, DailyTable)
                 Return True
-            Else : m_LastErrCode = CabineTRACKData.ErrorCode.GeneralError
-                m_LastErrMsg = "No response from HostControl thread"
+            Else
                 DailyRec = Nothing
                 Return False
             End If
-        Else : Return False
+        Else : m_LastErrCode = CabineTRACKData.ErrorCode.GeneralError
+            m_LastErrMsg = "No response from HostControl thread"
+            Return False
         End If
     End Function
     Public Function GetDailyRecord(ByVal BarCode As String, ByVal TagTID As String, ByRef DailyRec As DailyRecord) As Boolean
@@ -406,12 +409,13 @@ Public Class HostControl
             If Not CtrlEvent.IsError Then
                 DailyRec = CType(CtrlEvent.Data, DailyRecord)
                 Return True
-            Else : m_LastErrCode = CabineTRACKData.ErrorCode.GeneralError
-                m_LastErrMsg = "No response from HostControl thread"
+            Else
                 DailyRec = Nothing
                 Return False
             End If
-        Else : Return False
+        Else : m_LastErrCode = CabineTRACKData.ErrorCode.GeneralError
+            m_LastErrMsg = "No response from HostControl thread"
+            Return False
         End If
     End Function
     ''' <summary>

@@ -106,7 +106,7 @@ Public Class OMEGA128
            OMEGA128.FilterValueToAFI(FilterValues.Grouping), _
            OMEGA128.FilterValueToAFI(FilterValues.Pallet)
       Case Else
-        Dim Msg As String = String.Format("AFI code 0x{0:X} is not valid for this EPC Encoding.", Gen2PC, AFI)
+        Dim Msg As String = String.Format("AFI code 0x{0:X} is not valid for this EPC Encoding.", AFI)
         Throw New ArgumentException(Msg, "Gen2PC")
     End Select
     InitMelleLioTag(NumBits, Gen2PC, EPCData)
@@ -179,8 +179,9 @@ Public Class OMEGA128
 #Region "Methods - MelleLioTag Partials"
 
   Public Overrides Function GetEncodingString() As String
-    ' An enum argument formats as its member name, for example "SingleItem", not as the digit 0.
-    Return String.Format(EncodingScheme & ":{0}.{1}", FilterValue, UniqueData)
+    ' The filter is written as its digit, for example "OMEGA-128:0.ABC12345678", the form
+    ' ParseTagEncodingURI reads.
+    Return String.Format(EncodingScheme & ":{0}.{1}", CByte(FilterValue), UniqueData)
   End Function
 
   Public Function GetDisplayString() As String
@@ -245,16 +246,16 @@ Public Class OMEGA128
 
   Public Shared Function TryConvertTagDataToOMEGA128(ByVal Data As UShort()) As OMEGA128
     If Data Is Nothing Then Return Nothing
-    If Data.Length <> Functions.WordsPerEPC96 Then Return Nothing
+    If Data.Length <> Functions.WordTag0 + Functions.WordsForNumBits(OMEGA128.NumBits) Then Return Nothing
     Dim PC As UShort = Data(Functions.PCWord)
-    Dim EPCData As UShort() = ArrayEx.GetSubset(Data, Functions.WordTag0, Functions.WordsPerEPC96)
+    Dim EPCData As UShort() = ArrayEx.GetSubset(Data, Functions.WordTag0, Data.Length)
     Return TryConvertTagDataToOMEGA128(PC, EPCData)
   End Function
 
   Public Shared Function TryConvertTagDataToOMEGA128(ByVal Gen2PC As UShort, ByVal EPCData As UShort()) As OMEGA128
     If EPCData Is Nothing Then Return Nothing
-    ' Requires exactly 128 \ 8 = 16 entries.
-    If EPCData.Length <> OMEGA128.NumBits \ 8 Then Return Nothing
+    ' Requires exactly 128 \ 16 = 8 words.
+    If EPCData.Length <> Functions.WordsForNumBits(OMEGA128.NumBits) Then Return Nothing
     ' TryCast gives Nothing when the data parses as a different encoding.
     Return TryCast(TryConvertTagDataToEPCEncoding(Gen2PC, EPCData), OMEGA128)
   End Function
@@ -373,7 +374,8 @@ Public Class OMEGA128
     If Not Functions.GetNSIToggleBitFromPC(Gen2PC) Then Return False
     Dim AFI As Byte = Functions.GetAFIFromPC(Gen2PC)
     Try
-      AFIToFilterValue(AFI)
+      ' Masking keeps only the filter bits, so the AFI must come back whole to be this family's.
+      If FilterValueToAFI(AFIToFilterValue(AFI)) <> AFI Then Return False
     Catch ex As Exception
       Return False
     End Try
@@ -419,7 +421,7 @@ Public Class OMEGA128
       Throw New EPCFieldInvalidException(EncodingScheme, EPCField.Serial, SerialNumber, _
                                          "Cannot be greater than 14")
     End If
-    If Not Regex.IsMatch(SerialNumber, SerialNumberRegex) Then
+    If Not Regex.IsMatch(SerialNumber, "^" & SerialNumberRegex & "$") Then
       Throw New EPCFieldInvalidException(EncodingScheme, EPCField.Serial, SerialNumber)
     End If
     ' For A–Z and 0–9, UTF-8 writes one byte per character, so the byte count equals the checked
@@ -497,7 +499,7 @@ Public Class OMEGA128
     ' Leading zeros are dropped, so the text can come out shorter than the byte count. 14 bytes
     ' with 3 leading zeros give 11 characters and pass. With 4 leading zeros they give 10 and
     ' fail.
-    If Not Regex.IsMatch(Result.ToString(), SerialNumberRegex) Then
+    If Not Regex.IsMatch(Result.ToString(), "^" & SerialNumberRegex & "$") Then
       Throw New EPCFieldInvalidException(EncodingScheme, EPCField.Serial, EncodedSerialNumber, _
                                          "Invalid Serial Number Pattern Recognized")
     End If

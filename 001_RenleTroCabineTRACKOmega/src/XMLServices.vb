@@ -632,11 +632,10 @@ End Class
             ' is considered.
             Dim x As Date = Scan_Date.Date
             Try
-                ' TimeSpan.Parse accepts "[-][d.]hh:mm[:ss[.fffffff]]", so "19:13:45" gives 19
-                ' h 13 min 45 s. Text with an AM/PM suffix, like the "7:13:45 PM" in the
-                ' remarks, is not in that form and goes to the Catch. A Nothing Scan_Time
-                ' throws ArgumentNullException, which the Catch also takes.
-                ts = TimeSpan.Parse(Scan_Time)
+                ' The time of day of "19:13:45" or of the AM/PM form in the remarks,
+                ' "7:13:45 PM": both give 19 h 13 min 45 s. A Nothing Scan_Time throws
+                ' ArgumentNullException, which the Catch also takes.
+                ts = Date.Parse(Scan_Time, Globalization.CultureInfo.InvariantCulture).TimeOfDay
             Catch ex As Exception
                 ' The TimeSpan(Long) constructor reads its argument as 100-nanosecond ticks,
                 ' not seconds. For example, 10,000,000 ticks is one second, so a pooled value
@@ -644,7 +643,7 @@ End Class
                 ' so a bad Scan_Time never escapes as an exception.
                 ts = New TimeSpan(CLng(Global.Support.ConstantPool.GetInt32(980)))
             End Try
-            Return x
+            Return x.Add(ts)
         End Get
     End Property
     ''' <summary>
@@ -658,14 +657,16 @@ End Class
             Dim ord As Integer = Global.Support.ConstantPool.GetInt32(984)
             Dim ts As TimeSpan
             Try
-                ' This uses the same parse as ScanTimestamp, so the same inputs (AM/PM text,
-                ' Nothing, empty) end up in the Catch.
-                ts = TimeSpan.Parse(Scan_Time)
+                ' This uses the same parse as ScanTimestamp, so the same inputs (Nothing, empty)
+                ' end up in the Catch.
+                ts = Date.Parse(Scan_Time, Globalization.CultureInfo.InvariantCulture).TimeOfDay
             Catch ex As Exception
                 ' This fallback reads a different pool entry from ScanTimestamp's, so the two
                 ' getters may fall back to different spans for the same unreadable Scan_Time.
                 ts = New TimeSpan(CLng(Global.Support.ConstantPool.GetInt32(988)))
             End Try
+            ' The scan time in whole seconds since midnight.
+            ord = CInt(ts.TotalSeconds)
             Return ord
         End Get
     End Property

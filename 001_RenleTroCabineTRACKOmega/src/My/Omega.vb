@@ -31,13 +31,13 @@ Public Class AppBase
         Get
             ' Depends only on AssemblyName, so it changes whenever the process friendly name
             ' changes.
-            Return System.IO.Path.Combine("", Info.AssemblyName)
+            Return System.IO.Path.Combine(BaseAppDataDirectory, Info.AssemblyName)
         End Get
     End Property
 
     Public ReadOnly Property PersistentAppDataDirectory() As String
         Get
-            Return System.IO.Path.Combine("", Info.AssemblyName)
+            Return System.IO.Path.Combine(BasePersistantAppDataDirectory, Info.AssemblyName)
         End Get
     End Property
 End Class
@@ -76,10 +76,10 @@ Public Class AssyInfo
         Get
             Dim name As String = System.AppDomain.CurrentDomain.FriendlyName
 
-            ' The second argument is a length, not an end index. Start plus that length must stay
-            ' within the name or Substring throws. With no comma, IndexOf gives -1 and the cut
-            ' starts at index 1.
-            name = name.Substring(name.IndexOf(","c) + 2, name.IndexOf("."c))
+            ' The name after the first comma (the whole name when it has none), up to its first
+            ' dot: "App.exe" gives "App".
+            name = name.Substring(name.IndexOf(","c) + 1).Trim()
+            If name.IndexOf("."c) >= 0 Then name = name.Substring(0, name.IndexOf("."c))
 
             Return name
         End Get
