@@ -33,6 +33,8 @@ Public Class LocateTests
             Assert.Equal(184, BeepPeriod(form))
             Assert.True(Dialogs.PumpUntil(Function() form.VerticalProgressbar1.Value = 20))
             Assert.Equal(235, BeepPeriod(form))
+            ' Once the readings stop, the timeout clears the bar.
+            Assert.True(Dialogs.PumpUntil(Function() form.VerticalProgressbar1.Value = 0))
 
             form.BtnLocate.PerformClick()
             Assert.Equal("Locate", form.BtnLocate.Text)

@@ -64,14 +64,19 @@ Public Class PrintingTests
         offline.Start()
         Threading.Thread.Sleep(500)
         Assert.False(offline.IsConnected)
-        offline.Shutdown()
+        ' A printer that can't be reached still stops at once.
+        Assert.True(offline.ShutdownWithWait(2000))
     End Sub
 
     <Fact>
     Public Sub PrintTestFormSendsTheFullTestLabelAndCalibrates()
+        Dim running As PrinterControl = ConnectedPrinter("127.0.0.1")
+        LabelPrinting.Printer = running
         Using form As New frmPrintTest()
-            form.IpAddressTextBox.Text = "127.0.0.1"
             form.Show()
+            ' The form starts with the running printer's address and takes that printer's place.
+            Assert.Equal("127.0.0.1", form.IpAddressTextBox.Text)
+            Assert.True(Dialogs.PumpUntil(Function() Not running.IsRunning))
             mControl = LabelPrinting.Printer
             Assert.True(Dialogs.PumpUntil(Function() form.PrinterStatusLabel.Text = "Printer Connected"))
             form.PrintButton.PerformClick()
@@ -79,6 +84,13 @@ Public Class PrintingTests
             Assert.Contains("^FDTEST-REPACK^FS", mPrinter.Received())
             form.SecondMenuItem.PerformClick()
             Assert.True(mPrinter.WaitFor("~jc"))
+
+            ' An address typed in is the one the form's printer then uses.
+            form.IpAddressTextBox.Text = "127.0.0.2"
+            GetType(Control).GetMethod("OnValidated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(form.IpAddressTextBox, {EventArgs.Empty})
+            Assert.Equal("127.0.0.2", LabelPrinting.Printer.PrinterAddress)
+            Assert.True(Dialogs.PumpUntil(Function() Not mControl.IsRunning))
+            mControl = LabelPrinting.Printer
             form.Close()
         End Using
     End Sub
@@ -126,12 +138,12 @@ Public Class PrintingTests
         Assert.True(mPrinter.WaitFor("^FDBASE CABINET DOOR L^FS"))
 
         LabelPrintJob.CurrentRecord = Nothing
-        LabelPrintJob.PrintLabel(message)
+        Assert.False(LabelPrintJob.PrintLabel(message))
         Assert.Equal("Error sending print instructions to printer. Please Try Again.", message)
 
         mControl.ShutdownWithWait(2000)
         LabelPrinting.Printer = ConnectedPrinter("127.0.0.2")
-        LabelPrintJob.PrintLabel(message)
+        Assert.False(LabelPrintJob.PrintLabel(message))
         Assert.Equal("Error: Printer is offline.", message)
     End Sub
 

@@ -160,12 +160,10 @@ Module Globals
                 End If
                 alDisplayList.Add(.DisplayLine12)
 
-                ' An empty DisplayList_13 adds no entry, shifting the later fields up one index.
-                If Not String.IsNullOrEmpty(.DisplayLine13) Then
-
-
-                    alDisplayList.Add(.DisplayLine13)
+                If String.IsNullOrEmpty(.DisplayLine13) Then
+                    .DisplayLine13 = String.Empty
                 End If
+                alDisplayList.Add(.DisplayLine13)
 
                 If String.IsNullOrEmpty(.DisplayLine14) Then
                     .DisplayLine14 = String.Empty

@@ -158,6 +158,7 @@ Public Class PrinterControl : Inherits RenleTro.Threading.ThreadManager
         ' only when no IP address is set.
         mPortName = PortName
         mBaudRate = BaudRate
+        Return True
     End Function
 
     Public Function SetCommPort(ByVal PortName As String, ByVal BaudRate As Integer) As Boolean
@@ -280,10 +281,8 @@ Public Class PrinterControl : Inherits RenleTro.Threading.ThreadManager
                         RenleTro.Logger.AppLogger.LogMsg(RenleTro.Logger.LogLevel.Exception, "Unable to connect to the printer. Reconnect in {0} ms.", New Object() {})
 
                         mPollInterval = RECONNECT_INTERVAL
-                        ' Only a set mWaitEvent ends this wait early. ShutdownEvent is not watched
-                        ' here, so after a failed connect (30000 ms sleep in InitConnection plus
-                        ' 60000 ms here) shutdown can take about 90 s to be noticed.
-                        mWaitEvent.WaitOne(mPollInterval, False)
+                        ' A shutdown, or a set mWaitEvent, ends this wait early.
+                        Threading.WaitHandle.WaitAny(New Threading.WaitHandle() {ShutdownEvent, mWaitEvent}, mPollInterval, False)
                         Exit Try
                     End If
                 End If
@@ -377,7 +376,7 @@ Public Class PrinterControl : Inherits RenleTro.Threading.ThreadManager
         If (bSuccess = False) Then
             ' Connection error
             SetState(CtrlState.Faulted)
-            Threading.Thread.Sleep(30000)
+            ShutdownEvent.WaitOne(30000, False)
         Else
             ' Connection is good
             If (InitPrinter() = True) Then

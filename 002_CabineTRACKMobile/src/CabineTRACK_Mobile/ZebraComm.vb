@@ -142,7 +142,9 @@ Public Class ZebraComm
 
         ' Stale replies are cleared first so an earlier frame is not taken as the answer to this
         ' request.
-        m_ReplyQ.Clear()
+        SyncLock m_ReplyQ
+            m_ReplyQ.Clear()
+        End SyncLock
 
         If SendData(EkAsciiCodes.ENQ) Then
 
@@ -165,7 +167,9 @@ Public Class ZebraComm
 
         If Not Me.IsConnected Then Return False
 
-        m_ReplyQ.Clear()
+        SyncLock m_ReplyQ
+            m_ReplyQ.Clear()
+        End SyncLock
 
         If SendData(EkAsciiCodes.ESC) Then
 
@@ -199,7 +203,9 @@ Public Class ZebraComm
 
         ' Any failure during send or read is swallowed, and Nothing is returned, as on a timeout.
         Try
-            m_ReplyQ.Clear()
+            SyncLock m_ReplyQ
+                m_ReplyQ.Clear()
+            End SyncLock
             Dim SendOK As Boolean = SendData(EkStringCodes.GetConfig)
 
             Result = GetReply()
@@ -237,7 +243,9 @@ Public Class ZebraComm
 
         TimeoutTimer.Dispose()
 
-        Return m_ReplyQ.Dequeue
+        SyncLock m_ReplyQ
+            Return m_ReplyQ.Dequeue
+        End SyncLock
 
     End Function
 
@@ -353,8 +361,11 @@ Public Class ZebraComm
                 Static syncer As New Object
                 SyncLock syncer
                     Dim sw As IO.StreamWriter = IO.File.AppendText(file_path & file_name)
-                    sw.WriteLine(outString)
-                    sw.Close()
+                    Try
+                        sw.WriteLine(outString)
+                    Finally
+                        sw.Close()
+                    End Try
                     sw = Nothing
                 End SyncLock
             Catch ex As Exception
@@ -431,11 +442,14 @@ Public Class ZebraComm
         End Sub
 
         Private Sub EnqueueLastReply(thevalue As String)
-            ' Keeps the queue at CST_SMALL_Q_SIZE by dropping the oldest reply.
-            If (m_ReplyQ.Count >= AppConfig.CST_SMALL_Q_SIZE) Then
-                Dim removed As String = m_ReplyQ.Dequeue
-            End If
-            m_ReplyQ.Enqueue(thevalue)
+            ' Keeps the queue at CST_SMALL_Q_SIZE by dropping the oldest reply. The lock keeps the
+            ' caller's thread from clearing or taking from the queue meanwhile.
+            SyncLock m_ReplyQ
+                If (m_ReplyQ.Count >= AppConfig.CST_SMALL_Q_SIZE) Then
+                    Dim removed As String = m_ReplyQ.Dequeue
+                End If
+                m_ReplyQ.Enqueue(thevalue)
+            End SyncLock
         End Sub
 
         Private Sub Process_m_LastReply(thevalue As String)

@@ -250,7 +250,7 @@ Public Class clsRFID_Daily
                         Case "pinner-code" : rtnVal = .pinner_code
                         Case "char900" : rtnVal = .char900
                         Case "cart" : rtnVal = .cart
-                        Case "secton" : rtnVal = .section
+                        Case "section" : rtnVal = .section
                         Case "position" : rtnVal = .position
                         Case "orphan" : rtnVal = .orphan.ToString
                         Case "sub2kitchen#" : rtnVal = .sub2kitchenNum

@@ -348,14 +348,10 @@ Public Class clsStation
                 End If
                 alDisplayList.Add(DisplayList_12)
 
-                ' Unlike the other fields, an empty DisplayList_13 adds no entry. The list then
-                ' holds 19 entries and every later field moves up one index; for example,
-                ' DisplayList_14 sits at index 12 instead of 13.
-                If Not String.IsNullOrEmpty(DisplayList_13) Then
-
-
-                    alDisplayList.Add(DisplayList_13)
+                If String.IsNullOrEmpty(DisplayList_13) Then
+                    DisplayList_13 = String.Empty
                 End If
+                alDisplayList.Add(DisplayList_13)
 
                 If String.IsNullOrEmpty(DisplayList_14) Then
                     DisplayList_14 = String.Empty

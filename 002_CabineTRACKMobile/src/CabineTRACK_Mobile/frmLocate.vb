@@ -23,6 +23,7 @@ Public Class frmLocate
             MyBase.OnClosing(e)
             ' Disconnect the RFIDReader object (necessary for unmanaged code objects)
             Me.DisconnectRFID()
+            If Me.tmrEmitBeep IsNot Nothing Then Me.tmrEmitBeep.Dispose()
             Me.TeardownAudio()
         Catch ex As Exception
             Logger.AppLogger.LogMsg(Logger.LogLevel.Error, "{0}.{1} exception: '{2}'.", Me.Text, "OnClosing", ex.ToString)
@@ -179,8 +180,10 @@ Public Class frmLocate
                 Me.BtnLocate.Text = "Locate"
                 Me.locating = False
                 Me.VerticalProgressbar1.Value = 0
-                ' Stops the beep timer so no beeps continue after the search ends.
+                ' Stops the beep timer so no beeps continue after the search ends; the next
+                ' search's first reading starts it again whatever its period.
                 Me.tmrEmitBeep.Change(-1, 100)
+                Me.lastBeepFreq = GlobalVars.startBeepFreq
             End If
 
         Catch ex As Exception
@@ -231,7 +234,7 @@ Public Class frmLocate
 
                 For Each prop In ted
                     If prop.ContainsLocationInfo Then
-                        Me.TmrTagTimeout.Enabled = True
+                        Me.TmrTagTimeout.Enabled = False
 
                         perc = prop.LocationInfo.RelativeDistance
                         iFreq = defaultBeepFreq
@@ -258,7 +261,8 @@ Public Class frmLocate
                             End If
 
                         End If
-                        Me.TmrTagTimeout.Enabled = False
+                        ' Restarts the timeout, so it ticks only once readings stop coming.
+                        Me.TmrTagTimeout.Enabled = True
                     End If
                 Next
 
@@ -318,6 +322,7 @@ Public Class frmLocate
             ' With no location read for the timeout interval, beeping stops and the bar drops to
             ' zero.
             Dim changed As Boolean = Me.tmrEmitBeep.Change(-1, 100)
+            Me.lastBeepFreq = GlobalVars.startBeepFreq
             Me.VerticalProgressbar1.Value = 0
 
         Catch ex As Exception

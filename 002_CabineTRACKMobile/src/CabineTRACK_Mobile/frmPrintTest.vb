@@ -20,12 +20,17 @@ Public Class frmPrintTest
 
 
 
-    Private Sub frmPrintTest_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmPrintTest_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load, IpAddressTextBox.Validated
         Try
+            ' An empty box starts with the shared printer's address, and an entered address that
+            ' the shared printer has already changes nothing.
+            If Me.IpAddressTextBox.Text = "" AndAlso Global.App.Configuration.LabelPrinting.Printer IsNot Nothing Then Me.IpAddressTextBox.Text = Global.App.Configuration.LabelPrinting.Printer.PrinterAddress
+            If sender Is Me.IpAddressTextBox AndAlso Global.App.Configuration.LabelPrinting.Printer IsNot Nothing AndAlso Me.IpAddressTextBox.Text = Global.App.Configuration.LabelPrinting.Printer.PrinterAddress Then Exit Sub
             'create a new printer, wire up, then start
             Dim p_Config As New ZebraConfig(Me.IpAddressTextBox.Text, False)
-            ' This replaces the shared printer with one built from the address in the text box
-            ' when the form loads.
+            ' This replaces the shared printer, which is stopped, with one built from the address in
+            ' the text box when the form loads and when the address is entered.
+            If Global.App.Configuration.LabelPrinting.Printer IsNot Nothing Then Global.App.Configuration.LabelPrinting.Printer.Shutdown()
             Global.App.Configuration.LabelPrinting.Printer = New PrinterControl(p_Config)
             AddHandler Global.App.Configuration.LabelPrinting.Printer.ConnectionStatusChanged, AddressOf Me.OnConnectionStatusChanged
             AddHandler Global.App.Configuration.LabelPrinting.Printer.LabelPrinted, AddressOf Me.OnLabelPrinted

@@ -227,7 +227,7 @@ Partial Public Class frmProcess
                     ShowActionButtons()
                     ConfigureStationButtons()
                     ResetScreen()
-                Else
+                ElseIf loop_done Then
                     ShowActionButtons()
                     ArrangeNavButtons()
                     StatusLabel2.Text = "Mode: " & LabelPrinting.CurrentAction.ToString() & " - Reason: " & _reworkReason.Why.ToString()

@@ -162,6 +162,7 @@ Private Sub PrintRecord(ByVal sender As Object, ByVal e As EventArgs) Handles Ac
       End Using
       ResetScreen()
    Catch ex As Exception
+      AppLogger.LogMsgUncond(LogLevel.Error, "{0}: {1} {2}", Name, "PrintRecord", ex.ToString())
    End Try
 End Sub
 

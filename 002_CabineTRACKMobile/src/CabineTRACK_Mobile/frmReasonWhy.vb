@@ -60,9 +60,8 @@ Public Class frmReasonWhy
     Private Sub frmReasonWhy_Closing(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
 
         ' This runs on every close, whether the worker selected or cancelled, so the host control
-        ' reference is dropped either way.
+        ' reference is dropped either way. The form is already closing.
         Me.HostControl = Nothing
-        Me.Close()
 
     End Sub
 

@@ -155,6 +155,7 @@ Class AppSettings
             System.IO.File.Move(tmpFileName, mPath)
             Return True
         End If
+        System.IO.File.Delete(tmpFileName)
         Return False
     End Function
 
@@ -164,24 +165,25 @@ Class AppSettings
 
     Private Function WriteSettings(ByVal FilePath As String) As Boolean
         Try
-            Dim xmlout As New System.Xml.XmlTextWriter(FilePath, System.Text.Encoding.UTF8)
-            xmlout.WriteStartDocument()
-            ' The root element is named after this type's namespace, and ParseSettings looks it up
-            ' by the same name. Renaming the namespace makes older files load as defaults.
-            xmlout.WriteStartElement(mAppNamespace)
-            ' ======= BEGIN AppSettings =======
-            xmlout.WriteElementString("LicenseKey", mLicenseKey)
-            xmlout.WriteElementString("EnabledAntennas", mEnabledAntennas)
-            ' Numbers are written and later parsed with the current culture, so a culture change
-            ' between save and load can make parsing fail and reset everything to defaults.
-            xmlout.WriteElementString("InventoryTxPower_dBm", mInventoryTxPower_dBm.ToString)
-            xmlout.WriteElementString("InitTxPower_dBm", mInitTxPower_dBm.ToString)
-            xmlout.WriteElementString("HostIPAddress", mHostIPAddress)
-            xmlout.WriteElementString("HostPort", mHostPort.ToString)
-            ' ======= END AppSettings =======
-            xmlout.WriteEndElement()
-            xmlout.WriteEndDocument()
-            xmlout.Close()
+            Using xmlout As New System.Xml.XmlTextWriter(FilePath, System.Text.Encoding.UTF8)
+                xmlout.WriteStartDocument()
+                ' The root element is named after this type's namespace, and ParseSettings looks it up
+                ' by the same name. Renaming the namespace makes older files load as defaults.
+                xmlout.WriteStartElement(mAppNamespace)
+                ' ======= BEGIN AppSettings =======
+                xmlout.WriteElementString("LicenseKey", mLicenseKey)
+                xmlout.WriteElementString("EnabledAntennas", mEnabledAntennas)
+                ' Numbers are written and later parsed with the current culture, so a culture change
+                ' between save and load can make parsing fail and reset everything to defaults.
+                xmlout.WriteElementString("InventoryTxPower_dBm", mInventoryTxPower_dBm.ToString)
+                xmlout.WriteElementString("InitTxPower_dBm", mInitTxPower_dBm.ToString)
+                xmlout.WriteElementString("HostIPAddress", mHostIPAddress)
+                xmlout.WriteElementString("HostPort", mHostPort.ToString)
+                ' ======= END AppSettings =======
+                xmlout.WriteEndElement()
+                xmlout.WriteEndDocument()
+                xmlout.Close()
+            End Using
             Return True
         Catch ex As System.Exception
             ' An error occurred writing the settings file.

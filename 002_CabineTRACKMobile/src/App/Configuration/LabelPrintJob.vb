@@ -12,10 +12,10 @@ Friend Module LabelPrintJob
 
     ''' <summary>
     ''' The outcome is reported through message: completion, send error or offline. The outer Catch
-    ''' leaves message as the caller passed it.
+    ''' leaves message as the caller passed it. Returns True only when the label was sent.
     ''' </summary>
     Function PrintLabel(ByRef message As String) As Boolean
-        Dim b As Boolean = True
+        Dim b As Boolean = False
         Try
 
             If LabelPrinting.Printer.IsConnected Then

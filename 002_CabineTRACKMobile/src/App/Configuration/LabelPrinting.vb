@@ -168,12 +168,10 @@ Module LabelPrinting
                 End If
                 Dim index12 As Integer = DisplayItems.Add(.DisplayLine12)
 
-                ' Unlike every other slot, slot 13 is added only when it has text, and an empty
-                ' slot 13 is not normalized on the station. When it is empty, the list holds 19
-                ' items and slots 14 to 20 sit at indexes 12 to 18 instead of 13 to 19.
-                If Not String.IsNullOrEmpty(.DisplayLine13) Then
-                    Dim index13 As Integer = DisplayItems.Add(.DisplayLine13)
+                If String.IsNullOrEmpty(.DisplayLine13) Then
+                    .DisplayLine13 = String.Empty
                 End If
+                Dim index13 As Integer = DisplayItems.Add(.DisplayLine13)
 
                 If String.IsNullOrEmpty(.DisplayLine14) Then
                     .DisplayLine14 = String.Empty

@@ -218,6 +218,7 @@ Namespace App.Configuration
                 System.IO.File.Move(tempFile, m_FilePath)
                 Return True
             End If
+            System.IO.File.Delete(tempFile)
             Return False
         End Function
         ''' <summary>
@@ -229,22 +230,23 @@ Namespace App.Configuration
         End Function
         Private Function WriteFile(ByVal fileName As String) As Boolean
             Try
-                Dim writer As New XmlTextWriter(fileName, System.Text.Encoding.UTF8)
-                writer.WriteStartDocument()
-                writer.WriteStartElement(m_Namespace)
-                ' A Nothing value is written as an empty element and reads back as an empty
-                ' string. Under VB string comparison that still equals Nothing, so the setters do
-                ' not see a change.
-                writer.WriteElementString(StringTable.GetString(440), m_Title)
-                writer.WriteElementString(StringTable.GetString(461), m_Owner)
-                writer.WriteElementString(StringTable.GetString(492), MyClass.m_UpperLimit.ToString())
-                writer.WriteElementString(StringTable.GetString(533), MyClass.m_LowerLimit.ToString())
-                writer.WriteElementString(StringTable.GetString(564), m_Mode)
-                writer.WriteElementString(StringTable.GetString(591), m_Channel.ToString())
-                writer.WriteElementString(StringTable.GetString(608), m_Comment)
-                writer.WriteEndElement()
-                writer.WriteEndDocument()
-                writer.Close()
+                Using writer As New XmlTextWriter(fileName, System.Text.Encoding.UTF8)
+                    writer.WriteStartDocument()
+                    writer.WriteStartElement(m_Namespace)
+                    ' A Nothing value is written as an empty element and reads back as an empty
+                    ' string. Under VB string comparison that still equals Nothing, so the setters do
+                    ' not see a change.
+                    writer.WriteElementString(StringTable.GetString(440), m_Title)
+                    writer.WriteElementString(StringTable.GetString(461), m_Owner)
+                    writer.WriteElementString(StringTable.GetString(492), MyClass.m_UpperLimit.ToString(Globalization.CultureInfo.InvariantCulture))
+                    writer.WriteElementString(StringTable.GetString(533), MyClass.m_LowerLimit.ToString(Globalization.CultureInfo.InvariantCulture))
+                    writer.WriteElementString(StringTable.GetString(564), m_Mode)
+                    writer.WriteElementString(StringTable.GetString(591), m_Channel.ToString())
+                    writer.WriteElementString(StringTable.GetString(608), m_Comment)
+                    writer.WriteEndElement()
+                    writer.WriteEndDocument()
+                    writer.Close()
+                End Using
                 Return True
             Catch ex As System.Exception
             End Try
@@ -275,11 +277,10 @@ Namespace App.Configuration
                 Try
                     m_Title = root(StringTable.GetString(440)).InnerText
                     m_Owner = root(StringTable.GetString(461)).InnerText
-                    ' The numbers are parsed with the current culture, the same way WriteFile
-                    ' formats them, so a file reads back correctly only under the same number
-                    ' format.
-                    m_UpperLimit = System.Double.Parse(root(StringTable.GetString(492)).InnerText)
-                    m_LowerLimit = System.Double.Parse(root(StringTable.GetString(533)).InnerText)
+                    ' The numbers are parsed with the invariant culture, the same way WriteFile
+                    ' formats them, so a file reads back the same under any number format.
+                    m_UpperLimit = System.Double.Parse(root(StringTable.GetString(492)).InnerText, Globalization.CultureInfo.InvariantCulture)
+                    m_LowerLimit = System.Double.Parse(root(StringTable.GetString(533)).InnerText, Globalization.CultureInfo.InvariantCulture)
                     m_Mode = root(StringTable.GetString(564)).InnerText
                     m_Channel = System.Int32.Parse(root(StringTable.GetString(591)).InnerText)
                     m_Comment = root(StringTable.GetString(608)).InnerText
