@@ -1,6 +1,4 @@
 Imports System.ServiceModel
-Imports RenleTro.CabineTRACKData
-Imports RenleTro.EPCglobal
 
 
 ''' <summary>

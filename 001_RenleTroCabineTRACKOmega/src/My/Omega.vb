@@ -1,5 +1,4 @@
 Imports RenleTro.CabineTRACK.Omega
-Imports MelbeNo
 
 Namespace My
 ''' <summary>
