@@ -1,5 +1,4 @@
 Imports System.Runtime
-Imports Symbol.Barcode
 Imports RenleTro.CabineTRACK.Omega
 Imports RenleTro.Data
 Imports System.Data.SqlClient

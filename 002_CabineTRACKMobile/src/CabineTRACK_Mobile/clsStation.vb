@@ -1,8 +1,6 @@
 Imports RenleTro.Logger
 Imports RenleTro.Data
 Imports RenleTro.Data.SqlConnectionManager
-Imports RenleTro.SystemUtilities
-Imports NAExtensions
 Imports RenleTro.CabineTRACK.Omega
 Imports System.Data.SqlClient
 Imports Microsoft.VisualBasic.Logging

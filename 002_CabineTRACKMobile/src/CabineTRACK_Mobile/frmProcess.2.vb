@@ -8,8 +8,6 @@ Imports System.Text
 Imports RenleTro
 Imports RenleTro.Logger
 Imports RenleTro.CabineTRACK.Omega
-Imports RenleTro.CabineTRACK.Omega.S1
-Imports RenleTro.CabineTRACK.Omega.S2
 Imports RenleTro.RFID
 Imports RenleTro.RFID.Motorola
 Imports RenleTro.RFID.EPCglobal
