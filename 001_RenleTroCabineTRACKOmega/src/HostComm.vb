@@ -9,7 +9,7 @@ Public Class HostComm
     Private _HostUri As Uri
     Private _BasicHttpEndpoint As EndpointAddress
 
-    Private _IsConnected As Boolean = CType(False, Boolean)
+    Private _IsConnected As Boolean = False
     Private _StationNumber As String = ""
     Private _BasicHttpBinding As ServiceModel.Channels.Binding
 
@@ -24,14 +24,14 @@ Public Class HostComm
         ' Marks the station connected without contacting the server. The flag only becomes
         ' meaningful after the first call, since every call overwrites it with its own
         ' outcome.
-        _IsConnected = CType(True, Boolean)
+        _IsConnected = True
     End Sub
     Public Sub SetHostUri(ByVal HostUri As Uri)
         _HostUri = HostUri
         _BasicHttpEndpoint = New System.ServiceModel.EndpointAddress(_HostUri)
         ' Only the endpoint is rebuilt, and the binding made in the constructor is kept. Like
         ' the constructor, this marks the station connected without a server call.
-        _IsConnected = CType(True, Boolean)
+        _IsConnected = True
     End Sub
     ''' <summary>
     ''' Reflects the outcome of the last call made through this instance, not a live check of
@@ -48,17 +48,17 @@ Public Class HostComm
     ''' is set to "error" and IsConnected becomes False.
     ''' </summary>
     Public Function GetVersion(ByRef Version As String) As Boolean
-        Dim RetVal As Boolean = CType(False, Boolean)
+        Dim RetVal As Boolean = False
         Dim dc As CabineTRACKDataClient
         ' Each call builds a new client from the current binding and endpoint, so a host uri
         ' changed through SetHostUri applies from the next call on.
         dc = New CabineTRACKDataClient(_BasicHttpBinding, _BasicHttpEndpoint)
         Try
             Version = dc.GetVersion()
-            RetVal = CType(True, Boolean)
+            RetVal = True
         Catch ex As Exception
             Version = "error"
-            RetVal = CType(False, Boolean)
+            RetVal = False
         End Try
         dc = Nothing
         _IsConnected = RetVal
@@ -71,7 +71,7 @@ Public Class HostComm
     ''' <param name="ActivationKey">This is a short key phrase that can be configured from within the Host web site.</param>
     ''' <returns>The AuthenticationReply object</returns>
     Public Function AuthenticateStation(ByVal ActivationKey As String) As AuthenticationReply
-        Dim RetVal As Boolean = CType(False, Boolean)
+        Dim RetVal As Boolean = False
         Dim SvcProxy As CabineTRACKDataClient
         SvcProxy = New CabineTRACKDataClient(_BasicHttpBinding, _BasicHttpEndpoint)
         Dim LogOnResult As AuthenticationReply = Nothing
@@ -81,14 +81,14 @@ Public Class HostComm
             ' error reply moves the clock. A Nothing reply throws here and is caught below,
             ' and then the method returns Nothing, so callers must test for Nothing.
             UpdateClock(LogOnResult.CurrentTime, 1)
-            If LogOnResult.IsError = CType(False, Boolean) Then
+            If LogOnResult.IsError = False Then
             End If
             ' Only IsTxError decides IsConnected. A reply with IsError set still leaves the
             ' station marked as connected.
-            RetVal = CType(LogOnResult.IsTxError, Boolean) = CType(False, Boolean)
+            RetVal = Not LogOnResult.IsTxError
         Catch ex As Exception
             'ex  Error on opening, Airplane Connection?
-            RetVal = CType(False, Boolean)
+            RetVal = False
         End Try
         SvcProxy = Nothing
         _IsConnected = RetVal
@@ -99,7 +99,7 @@ Public Class HostComm
     ''' During this call, the Host is asked to validate the station number and return the current status information for its operation.
     ''' </summary>
     Public Function StationLogOn(ByVal AuthToken As String, ByVal StationNumber As Integer) As Station
-        Dim RetVal As Boolean = CType(False, Boolean)
+        Dim RetVal As Boolean = False
         Dim SvcProxy As CabineTRACKDataClient
         SvcProxy = New CabineTRACKDataClient(_BasicHttpBinding, _BasicHttpEndpoint)
         Dim LogOnResult As Station = Nothing
@@ -108,11 +108,11 @@ Public Class HostComm
             ' As in AuthenticateStation, the clock is set before errors are checked, and a
             ' Nothing reply makes the method return Nothing.
             UpdateClock(LogOnResult.CurrentTime, 1)
-            If LogOnResult.IsError = CType(False, Boolean) Then
+            If LogOnResult.IsError = False Then
             End If
-            RetVal = CType(LogOnResult.IsTxError, Boolean) = CType(False, Boolean)
+            RetVal = Not LogOnResult.IsTxError
         Catch ex As Exception
-            RetVal = CType(False, Boolean)
+            RetVal = False
         End Try
         SvcProxy = Nothing
         _IsConnected = RetVal
@@ -123,19 +123,19 @@ Public Class HostComm
     ''' When exiting the app, or moving to another user, this call will notify the Host that the current user has left.
     ''' </summary>
     Public Function StationLogOff(ByVal AuthToken As String) As AuthenticationReply
-        Dim RetVal As Boolean = CType(False, Boolean)
+        Dim RetVal As Boolean = False
         Dim SvcProxy As CabineTRACKDataClient
         SvcProxy = New CabineTRACKDataClient(_BasicHttpBinding, _BasicHttpEndpoint)
         Dim LogOffResult As AuthenticationReply = Nothing
         Try
             LogOffResult = SvcProxy.StationLogOff(AuthToken)
             UpdateClock(LogOffResult.CurrentTime, 1)
-            If LogOffResult.IsError = CType(False, Boolean) Then
+            If LogOffResult.IsError = False Then
                 'all done.
             End If
-            RetVal = CType(LogOffResult.IsTxError, Boolean) = CType(False, Boolean)
+            RetVal = Not LogOffResult.IsTxError
         Catch ex As Exception
-            RetVal = CType(False, Boolean)
+            RetVal = False
         End Try
         SvcProxy = Nothing
         _IsConnected = RetVal
@@ -146,20 +146,20 @@ Public Class HostComm
     ''' When the app is closing, you can ask the Host to disconnect. This is a nice way to close the session. The Track remains logged on until everyone logs back on.
     ''' </summary>
     Public Function StationDisconnect(ByVal AuthToken As String) As AuthenticationReply
-        Dim RetVal As Boolean = CType(False, Boolean)
+        Dim RetVal As Boolean = False
         Dim SvcProxy As CabineTRACKDataClient
         SvcProxy = New CabineTRACKDataClient(_BasicHttpBinding, _BasicHttpEndpoint)
         Dim DisconnectResult As AuthenticationReply = Nothing
         Try
             DisconnectResult = SvcProxy.StationDisconnect(AuthToken)
             UpdateClock(DisconnectResult.CurrentTime, 1)
-            If DisconnectResult.IsError = CType(False, Boolean) Then
+            If DisconnectResult.IsError = False Then
                 'all done.
             End If
-            RetVal = CType(DisconnectResult.IsTxError, Boolean) = CType(False, Boolean)
+            RetVal = Not DisconnectResult.IsTxError
         Catch ex As Exception
             'ex  Error on opening, Airplane Connection?
-            RetVal = CType(False, Boolean)
+            RetVal = False
         End Try
         SvcProxy = Nothing
         _IsConnected = RetVal
@@ -170,7 +170,7 @@ Public Class HostComm
     ''' Each time we start, we pass the UpTime as a string made of its days, hours, minutes, seconds and milliseconds.
     ''' </summary>
     Public Function SetStationStatus(ByVal AuthToken As String, ByVal UpTime As TimeSpan, ByVal StnStatus As StationStatus) As AuthenticationReply
-        Dim RetVal As Boolean = CType(False, Boolean)
+        Dim RetVal As Boolean = False
         Dim SvcProxy As CabineTRACKDataClient
         Dim StatusResult As AuthenticationReply = Nothing
         SvcProxy = New CabineTRACKDataClient(_BasicHttpBinding, _BasicHttpEndpoint)
@@ -181,13 +181,13 @@ Public Class HostComm
             Dim DurAsStr As String = "Dy:" & UpTime.Days.ToString & " Hr:" & UpTime.Hours.ToString & " Mn:" & UpTime.Minutes.ToString & " Sc:" & UpTime.Seconds & " Ms:" & UpTime.Milliseconds & ""
             StatusResult = SvcProxy.SetStationStatus(AuthToken, DurAsStr, StnStatus.IsEnabled, StnStatus.IsRunning, StnStatus.ReaderOnLine)
             UpdateClock(StatusResult.CurrentTime, 1)
-            RetVal = CType(StatusResult.IsTxError, Boolean) = CType(False, Boolean)
+            RetVal = Not StatusResult.IsTxError
         Catch ex As Exception
             ' Any failure, including a Nothing reply from the service, is replaced by a
             ' saveFailed reply. So this method never returns Nothing, unlike the log on and
             ' lookup calls.
             StatusResult = New AuthenticationReply(CabineTRACKData.ErrorCode.saveFailed, "Unable to send a Station update.")
-            RetVal = CType(False, Boolean)
+            RetVal = False
         End Try
         SvcProxy = Nothing
         _IsConnected = RetVal
@@ -195,18 +195,18 @@ Public Class HostComm
     End Function
 
     Public Function SendTagObservation(ByVal AuthToken As String, ByVal TagObs As TagObservation) As AuthenticationReply
-        Dim RetVal As Boolean = CType(False, Boolean)
+        Dim RetVal As Boolean = False
         Dim SvcProxy As CabineTRACKDataClient
         Dim ObsResult As AuthenticationReply = Nothing
         SvcProxy = New CabineTRACKDataClient(_BasicHttpBinding, _BasicHttpEndpoint)
         Try
             ObsResult = SvcProxy.LogTagObservation(AuthToken, TagObs)
-            RetVal = CType(ObsResult.IsTxError, Boolean) = CType(False, Boolean)
+            RetVal = Not ObsResult.IsTxError
         Catch ex As Exception
             ' Same rule as SetStationStatus: this never returns Nothing. Tag observation
             ' replies do not update the clock.
             ObsResult = New AuthenticationReply(CabineTRACKData.ErrorCode.saveFailed, "Unable to save this entry.")
-            RetVal = CType(False, Boolean)
+            RetVal = False
         End Try
         SvcProxy = Nothing
         _IsConnected = RetVal
@@ -214,7 +214,7 @@ Public Class HostComm
     End Function
 
     Public Function GetWhyReasonCodeTable(ByVal AuthToken As String) As WhyReworkResult
-        Dim RetVal As Boolean = CType(False, Boolean)
+        Dim RetVal As Boolean = False
         Dim SvcProxy As CabineTRACKDataClient
         SvcProxy = New CabineTRACKDataClient(_BasicHttpBinding, _BasicHttpEndpoint)
         Dim WhyReasonResult As WhyReworkResult = Nothing
@@ -223,9 +223,9 @@ Public Class HostComm
             ' IsConnected is False in both cases. The daily table, daily record and inspector
             ' lookups follow the same rule.
             WhyReasonResult = SvcProxy.GetWhyReasonCodeTable(AuthToken)
-            RetVal = CType(WhyReasonResult.IsTxError, Boolean) = CType(False, Boolean)
+            RetVal = Not WhyReasonResult.IsTxError
         Catch ex As Exception
-            RetVal = CType(False, Boolean)
+            RetVal = False
         End Try
         SvcProxy = Nothing
         _IsConnected = RetVal
@@ -233,15 +233,15 @@ Public Class HostComm
     End Function
 
     Public Function GetDailyTable(ByVal AuthToken As String, ByVal BarCode As String, ByVal TagTID As String) As DailyTable
-        Dim RetVal As Boolean = CType(False, Boolean)
+        Dim RetVal As Boolean = False
         Dim SvcProxy As CabineTRACKDataClient
         SvcProxy = New CabineTRACKDataClient(_BasicHttpBinding, _BasicHttpEndpoint)
         Dim ResultTable As DailyTable = Nothing
         Try
             ResultTable = SvcProxy.GetDailyTable(AuthToken, BarCode, TagTID)
-            RetVal = CType(ResultTable.IsTxError, Boolean) = CType(False, Boolean)
+            RetVal = Not ResultTable.IsTxError
         Catch ex As Exception
-            RetVal = CType(False, Boolean)
+            RetVal = False
         End Try
         SvcProxy = Nothing
         _IsConnected = RetVal
@@ -249,15 +249,15 @@ Public Class HostComm
     End Function
 
     Public Function GetDailyRecord(ByVal AuthToken As String, ByVal BarCode As String, ByVal TagTID As String) As DailyRecord
-        Dim RetVal As Boolean = CType(False, Boolean)
+        Dim RetVal As Boolean = False
         Dim SvcProxy As CabineTRACKDataClient
         SvcProxy = New CabineTRACKDataClient(_BasicHttpBinding, _BasicHttpEndpoint)
         Dim ResultTable As DailyRecord = Nothing
         Try
             ResultTable = SvcProxy.GetDailyRecord(AuthToken, BarCode, TagTID)
-            RetVal = CType(ResultTable.IsTxError, Boolean) = CType(False, Boolean)
+            RetVal = Not ResultTable.IsTxError
         Catch ex As Exception
-            RetVal = CType(False, Boolean)
+            RetVal = False
         End Try
         SvcProxy = Nothing
         _IsConnected = RetVal
@@ -265,15 +265,15 @@ Public Class HostComm
     End Function
 
     Public Function GetInspectorRecord(ByVal AuthToken As String, ByVal InspectorCode As String) As InspectdrRecord
-        Dim RetVal As Boolean = CType(False, Boolean)
+        Dim RetVal As Boolean = False
         Dim SvcProxy As CabineTRACKDataClient
         SvcProxy = New CabineTRACKDataClient(_BasicHttpBinding, _BasicHttpEndpoint)
         Dim InspectorInfo As InspectdrRecord = Nothing
         Try
             InspectorInfo = SvcProxy.GetInspectorRecord(AuthToken, InspectorCode)
-            RetVal = CType(InspectorInfo.IsTxError, Boolean) = CType(False, Boolean)
+            RetVal = Not InspectorInfo.IsTxError
         Catch ex As Exception
-            RetVal = CType(False, Boolean)
+            RetVal = False
         End Try
         SvcProxy = Nothing
         _IsConnected = RetVal

@@ -50,7 +50,7 @@ Public Class HostControl
             EventProcessed = New ManualResetEvent(False)
         End Sub
         Public Overrides Function ToString() As String
-            Dim Result As String = CType(EventId, CtrlEventId).ToString
+            Dim Result As String = EventId.ToString
             If Me.Data IsNot Nothing Then
                 Result = Result & ": " & Me.Data.ToString
             End If
@@ -155,7 +155,7 @@ Public Class HostControl
         Return Encoded
     End Function
     Private Shared Function MakeHostUriString(ByVal Server As String, ByVal Port As Integer) As String
-        Return (New String(CType("net.tcp://" & Server & ":" & Port.ToString & "/", Char())))
+        Return "net.tcp://" & Server & ":" & Port.ToString & "/"
     End Function
     Public Sub Restart(ByVal Host As String, ByVal Port As Integer)
         Me.Restart(New Uri(MakeHostUriString(Host, Port)))

@@ -135,10 +135,9 @@ Public Class OMEGA128
 
   Public Property Reserved_1() As Byte
     Get
-      Dim Value As Byte = CByte(GetEPCField(CNE_Reserved_1, _
+      Return CByte(GetEPCField(CNE_Reserved_1, _
           CNE_Reserved_1_SingleItem_StartBit, CNE_Reserved_1_SingleItem_EndBit, _
           CNE_Reserved_1_SingleItem_NumBits, CNE_Reserved_1_SingleItem_Value))
-      Return Value
 
     End Get
     Set(ByVal value As Byte)
@@ -222,7 +221,7 @@ Public Class OMEGA128
   ''' <summary>Compare two OMEGA Tags based on their EPC memory.</summary>
   Public Shared Shadows Function Compare(ByVal v1 As RenleTro.CabineTRACK.Omega.MelleLio.MelleLioTag, _
                                          ByVal v2 As RenleTro.CabineTRACK.Omega.MelleLio.MelleLioTag) As Integer
-    Return EPCMemory.Compare(CType(v1, EPCMemory), CType(v2, EPCMemory))
+    Return EPCMemory.Compare(v1, v2)
   End Function
 
   Public Function IsValid() As Boolean
@@ -275,7 +274,7 @@ Public Class OMEGA128
       Dim Result As EPCEncoding = Nothing
       ' The Boolean result is not consulted. The caller gets whatever Result holds, and any
       ' exception becomes Nothing.
-      Dim Success As Boolean = EPCEncodingFactory.TryParseHex(TagHex, Result)
+      EPCEncodingFactory.TryParseHex(TagHex, Result)
       Return Result
     Catch ex As Exception
       Return Nothing
@@ -288,7 +287,7 @@ Public Class OMEGA128
       ' dot and the EPC words.
       Dim TagHex As String = Gen2PC.ToString("X4") & "." & ArrayEx.AsString(EPCData, "X4", "")
       Dim Result As EPCEncoding = Nothing
-      Dim Success As Boolean = EPCEncodingFactory.TryParseHex(TagHex, Result)
+      EPCEncodingFactory.TryParseHex(TagHex, Result)
       Return Result
     Catch
       Return Nothing
@@ -298,7 +297,7 @@ Public Class OMEGA128
   Public Shared Function TryConvertRawURIToEPCEncoding(ByVal RawURI As String) As EPCEncoding
     Try
       Dim Result As EPCEncoding = Nothing
-      Dim Success As Boolean = EPCEncodingFactory.TryParseRawUri(RawURI, Result)
+      EPCEncodingFactory.TryParseRawUri(RawURI, Result)
       Return Result
     Catch ex As Exception
       Return Nothing
@@ -325,7 +324,7 @@ Public Class OMEGA128
       Dim SerialNumber As String = ArrFinal(1)
 
       Try
-        Return New OMEGA128(CType(FilterValue, OMEGA128.FilterValues), SerialNumber)
+        Return New OMEGA128(FilterValue, SerialNumber)
       Catch ex As Exception
         Throw ex
       End Try
@@ -442,7 +441,7 @@ Public Class OMEGA128
   Protected Shared Function IsSerialNumberValid(ByVal EncodedSerialNumber As Byte()) As Boolean
     Dim Result As Boolean = False
     Try
-      Dim Ignored As String = DecodeSerialNumber(EncodedSerialNumber)
+      DecodeSerialNumber(EncodedSerialNumber)
       Result = True
     Catch ex As Exception
       Result = False

@@ -104,7 +104,7 @@ Public Class Station
     End Property
     Public ReadOnly Property IsTxError() As Boolean
         Get
-            Return (ErrCode < CabineTRACKData.ErrorCode.Success) = True
+            Return (ErrCode < CabineTRACKData.ErrorCode.Success)
         End Get
     End Property
 
