@@ -34,13 +34,13 @@ Public Class AuthenticationReply
 		Me.ErrMsg = ErrMsg
 	End Sub
 
-	Public Sub New(AuthToken As String, AssignedStatonNumber As Integer)
+	Public Sub New(AuthToken As String, AssignedStationNumber As Integer)
 		MyClass.New()
 		ErrCode = CType(Support.ConstantPool.GetInt32(436), CabineTRACKData.ErrorCode)
 		ErrMsg = "Login Successful"
 		' AuthToken is set only here; the other constructors leave it Nothing.
 		Me.AuthToken = AuthToken
-		AssignedStationNumber = AssignedStatonNumber
+		Me.AssignedStationNumber = AssignedStationNumber
 	End Sub
 
 	Public ReadOnly Property IsError() As Boolean

@@ -45,7 +45,7 @@ Public Module CabineTRACKData
         InvalidAuthToken = 10
         
         ''' <summary>
-        ''' 255 stands apart from the 0 to 7 run, leaving 8 to 254 unused.
+        ''' 255 stands apart from the 0 to 10 run, leaving 11 to 254 unused.
         ''' </summary>
         Unkown = 255
     End Enum

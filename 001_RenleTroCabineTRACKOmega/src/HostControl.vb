@@ -97,7 +97,7 @@ Public Class HostControl
         Me.New(New Uri(MakeHostUriString(Host, Port)), SerialNumber)
     End Sub
     Public Sub New(ByVal HostUri As Uri, ByVal SerialNumber As String)
-        m_MaxRetrySeconds = ConstantPool.GetInt32(1860)
+        m_RetryWaitMilliseconds = ConstantPool.GetInt32(1860)
         m_HostControlState = CtrlState.Stopped
 
         m_ForceConnectionReset = New ManualResetEvent(False)
@@ -233,7 +233,7 @@ Public Class HostControl
         Get
             ' TickCount is milliseconds since boot. For example, 90,000 gives 1 minute 30
             ' seconds.
-            Return TimeSpan.FromMilliseconds(CDbl(System.Math.Abs(OpenNETCF.Environment2.TickCount)))
+            Return TimeSpan.FromMilliseconds(System.Math.Abs(OpenNETCF.Environment2.TickCount))
         End Get
     End Property
     Public Overrides ReadOnly Property Name() As String
@@ -487,7 +487,7 @@ Public Class HostControl
             (Not m_AuthReplyCode.IsError)
 
     End Function
-    Private m_MaxRetrySeconds As Integer
+    Private m_RetryWaitMilliseconds As Integer
     Private m_HostControlState As CtrlState
 
     Private m_ControlEvents As BlockingQueue(Of CtrlEvent)
@@ -524,7 +524,6 @@ Public Class HostControl
         Dim NextStatusUpdate As DateTime
         Dim StatusUpdateWait As Integer
         Dim WaitHandles() As WaitHandle
-        Dim CommConnected As Boolean
         Dim Index As Integer
         ' The TimeSpan is built from three constants taken as hours, minutes and seconds.
         m_LastLogOnTimestamp = Date.Now.Subtract(New TimeSpan(ConstantPool.GetInt32(1536), ConstantPool.GetInt32(1540), ConstantPool.GetInt32(1544)))
@@ -541,7 +540,7 @@ Public Class HostControl
         StatusUpdateWait = ConstantPool.GetInt32(1588)
         TagObsSent = 0
         RetryTimer = New Stopwatch()
-        m_MaxRetrySeconds = ConstantPool.GetInt32(1596)
+        m_RetryWaitMilliseconds = ConstantPool.GetInt32(1596)
         RetryTimer.Start()
         NextStatusUpdate = Now
         Signaled = False
@@ -565,17 +564,15 @@ Public Class HostControl
                     End If
                     m_Comm.SetHostUri(m_HostUri)
                 End If
-                CommConnected = m_Comm.IsConnected
                 If Not IsConnected Then
                     If WasConnected Then
                         RetryTimer = Stopwatch.StartNew()
                         RaiseEvent ConnectionStatusChanged(Me, False)
                         WasConnected = False
                     End If
-                    ' m_MaxRetrySeconds is compared with elapsed milliseconds, so its value
-                    ' acts as a count of milliseconds. A stopped, reset timer reads zero and
-                    ' never passes this test; every path that must retry calls StartNew again.
-                    If RetryTimer.ElapsedMilliseconds > m_MaxRetrySeconds Then
+                    ' A stopped, reset timer reads zero and never passes this test; every path
+                    ' that must retry calls StartNew again.
+                    If RetryTimer.ElapsedMilliseconds > m_RetryWaitMilliseconds Then
                         ' The timer stops here. On a successful authentication it stays
                         ' stopped at zero until the link drops and the WasConnected branch
                         ' restarts it.
@@ -594,20 +591,20 @@ Public Class HostControl
                                 ' last failure.
                                 Select Case CInt(m_AuthReplyCode.ErrCode) - ConstantPool.GetInt32(1636)
                                     Case 0
-                                        m_MaxRetrySeconds = ConstantPool.GetInt32(1640)
+                                        m_RetryWaitMilliseconds = ConstantPool.GetInt32(1640)
                                     Case 1
-                                        m_MaxRetrySeconds = ConstantPool.GetInt32(1644)
+                                        m_RetryWaitMilliseconds = ConstantPool.GetInt32(1644)
                                     Case 3
-                                        m_MaxRetrySeconds = ConstantPool.GetInt32(1648)
+                                        m_RetryWaitMilliseconds = ConstantPool.GetInt32(1648)
                                     Case 5
-                                        m_MaxRetrySeconds = ConstantPool.GetInt32(1652)
+                                        m_RetryWaitMilliseconds = ConstantPool.GetInt32(1652)
                                 End Select
                                 RetryTimer = Stopwatch.StartNew()
                             ElseIf AutoLogOnStation Then
                                 ' auto logon code
                                 m_SubscriberStationInfo = m_Comm.StationLogOn(m_AuthReplyCode.AuthToken, m_AuthReplyCode.AssignedStationNumber)
                                 If m_SubscriberStationInfo.IsError Then
-                                    m_MaxRetrySeconds = ConstantPool.GetInt32(1656)
+                                    m_RetryWaitMilliseconds = ConstantPool.GetInt32(1656)
 
                                     ' The station's logon error is copied into the
                                     ' authentication reply so that IsConnected and
@@ -739,7 +736,7 @@ Public Class HostControl
     ''' <param name="StationNumber"></param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Private Function PosAuthOnLostConn(ByVal StationNumber As Integer) As Boolean
+    Private Function ReauthenticateOnLostConnection(ByVal StationNumber As Integer) As Boolean
         Dim Result As Boolean = False
         ' This overwrites the shared authentication reply. The token used on the retry in each
         ' caller comes from here.
@@ -769,8 +766,8 @@ Public Class HostControl
             ' send StationUpTime (validates authentication)
             m_AuthReplyCode = m_Comm.SetStationStatus(m_AuthReplyCode.AuthToken, UpTime, m_ReportedStationStatus)
             If m_AuthReplyCode.ErrCode = CabineTRACKData.ErrorCode.InvalidAuthToken Then
-                ' try processing MessageLite again - solves the bad AuthToken problem.
-                If PosAuthOnLostConn(m_SubscriberStationInfo.StationNum) Then
+                ' authenticate again - solves the bad AuthToken problem.
+                If ReauthenticateOnLostConnection(m_SubscriberStationInfo.StationNum) Then
                     ' force update
                     m_AuthReplyCode = m_Comm.SetStationStatus(m_AuthReplyCode.AuthToken, UpTime, m_ReportedStationStatus)
                 End If
@@ -792,8 +789,8 @@ Public Class HostControl
             ' always try station logoff
             m_AuthReplyCode = m_Comm.StationLogOff(m_AuthReplyCode.AuthToken)
             If m_AuthReplyCode.ErrCode = CabineTRACKData.ErrorCode.InvalidAuthToken Then
-                ' try processing MessageLite again - solves the bad AuthToken problem.
-                If PosAuthOnLostConn(m_SubscriberStationInfo.StationNum) Then
+                ' authenticate again - solves the bad AuthToken problem.
+                If ReauthenticateOnLostConnection(m_SubscriberStationInfo.StationNum) Then
                     ' force update
                     m_AuthReplyCode = m_Comm.StationLogOff(m_AuthReplyCode.AuthToken)
                 End If
@@ -816,8 +813,8 @@ Public Class HostControl
             ' replaced with the Station result.
             m_SubscriberStationInfo = m_Comm.StationLogOn(m_AuthReplyCode.AuthToken, DirectCast(ctrlEvent.Data, Integer))
             If m_SubscriberStationInfo.ErrCode = CabineTRACKData.ErrorCode.InvalidAuthToken Then
-                ' try processing MessageLite again - solves the bad AuthToken problem.
-                If PosAuthOnLostConn(DirectCast(ctrlEvent.Data, Integer)) Then
+                ' authenticate again - solves the bad AuthToken problem.
+                If ReauthenticateOnLostConnection(DirectCast(ctrlEvent.Data, Integer)) Then
                     ' force update
                     m_SubscriberStationInfo = m_Comm.StationLogOn(m_AuthReplyCode.AuthToken, DirectCast(ctrlEvent.Data, Integer))
                 End If
@@ -845,8 +842,8 @@ Public Class HostControl
                 ReaderArgs.BarCode, _
                 ReaderArgs.TagTid)
                 If DailyTableRecord.ErrCode = CabineTRACKData.ErrorCode.InvalidAuthToken Then
-                    ' try processing MessageLite again - solves the bad AuthToken problem.
-                    If PosAuthOnLostConn(m_SubscriberStationInfo.StationNum) Then
+                    ' authenticate again - solves the bad AuthToken problem.
+                    If ReauthenticateOnLostConnection(m_SubscriberStationInfo.StationNum) Then
                         ' force update
                         DailyTableRecord = m_Comm.GetDailyTable(m_AuthReplyCode.AuthToken, _
                         ReaderArgs.BarCode, _
@@ -869,8 +866,8 @@ Public Class HostControl
                 ReaderArgs.BarCode, _
                 ReaderArgs.TagTid)
                 If DailyRecord.ErrCode = CabineTRACKData.ErrorCode.InvalidAuthToken Then
-                    ' try processing MessageLite again - solves the bad AuthToken problem.
-                    If PosAuthOnLostConn(m_SubscriberStationInfo.StationNum) Then
+                    ' authenticate again - solves the bad AuthToken problem.
+                    If ReauthenticateOnLostConnection(m_SubscriberStationInfo.StationNum) Then
                         ' force update
                         DailyRecord = m_Comm.GetDailyRecord(m_AuthReplyCode.AuthToken, _
                         ReaderArgs.BarCode, _
@@ -896,8 +893,8 @@ Public Class HostControl
             InspectorRecord = m_Comm.GetInspectorRecord(m_AuthReplyCode.AuthToken, _
             InspectorCode)
             If InspectorRecord.ErrCode = CabineTRACKData.ErrorCode.InvalidAuthToken Then
-                ' try processing MessageLite again - solves the bad AuthToken problem.
-                If PosAuthOnLostConn(m_SubscriberStationInfo.StationNum) Then
+                ' authenticate again - solves the bad AuthToken problem.
+                If ReauthenticateOnLostConnection(m_SubscriberStationInfo.StationNum) Then
                     ' force update
                     InspectorRecord = m_Comm.GetInspectorRecord(m_AuthReplyCode.AuthToken, _
                     InspectorCode)
@@ -926,8 +923,8 @@ Public Class HostControl
             ' failed. Only an InvalidAuthToken retry changes the shared reply.
             ReplyCode = m_Comm.SendTagObservation(m_AuthReplyCode.AuthToken, TagObs)
             If ReplyCode.ErrCode = CabineTRACKData.ErrorCode.InvalidAuthToken Then
-                ' try processing MessageLite again - solves the bad AuthToken problem.
-                If PosAuthOnLostConn(m_SubscriberStationInfo.StationNum) Then
+                ' authenticate again - solves the bad AuthToken problem.
+                If ReauthenticateOnLostConnection(m_SubscriberStationInfo.StationNum) Then
                     ' force update
                     ReplyCode = m_Comm.SendTagObservation(m_AuthReplyCode.AuthToken, TagObs)
                 End If
@@ -954,8 +951,8 @@ Public Class HostControl
         Try
             ReplyCode = m_Comm.SendTagObservation(m_AuthReplyCode.AuthToken, TagObs)
             If ReplyCode.ErrCode = CabineTRACKData.ErrorCode.InvalidAuthToken Then
-                ' try processing MessageLite again - solves the bad AuthToken problem.
-                If PosAuthOnLostConn(m_SubscriberStationInfo.StationNum) Then
+                ' authenticate again - solves the bad AuthToken problem.
+                If ReauthenticateOnLostConnection(m_SubscriberStationInfo.StationNum) Then
                     ' force update
                     ReplyCode = m_Comm.SendTagObservation(m_AuthReplyCode.AuthToken, TagObs)
                 End If
@@ -977,8 +974,8 @@ Public Class HostControl
         Try
             ReworkValuesResult = m_Comm.GetWhyReasonCodeTable(m_AuthReplyCode.AuthToken)
             If ReworkValuesResult.ErrCode = CabineTRACKData.ErrorCode.InvalidAuthToken Then
-                ' try processing MessageLite again - solves the bad AuthToken problem.
-                If PosAuthOnLostConn(m_SubscriberStationInfo.StationNum) Then
+                ' authenticate again - solves the bad AuthToken problem.
+                If ReauthenticateOnLostConnection(m_SubscriberStationInfo.StationNum) Then
                     ' force update
                     ReworkValuesResult = m_Comm.GetWhyReasonCodeTable(m_AuthReplyCode.AuthToken)
                 End If

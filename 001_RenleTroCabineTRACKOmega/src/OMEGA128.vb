@@ -120,9 +120,9 @@ Public Class OMEGA128
     Get
       ' The filter is not stored separately. It is recomputed from the PC word's AFI bits on every
       ' read (Me.AFI is the family's AFI, not this tag's).
-      Dim AFI As FilterValues = Gen2PCToFilterValue(mProtocolControl)
-      ValidateFilterValue(AFI)
-      Return AFI
+      Dim Value As FilterValues = Gen2PCToFilterValue(mProtocolControl)
+      ValidateFilterValue(Value)
+      Return Value
     End Get
     Set(ByVal value As FilterValues)
       ValidateFilterValue(value)
@@ -311,7 +311,7 @@ Public Class OMEGA128
     ' This check is case-sensitive and loose. It only decides whether to add the prefix, and the
     ' strict pattern below still decides validity.
     If Regex.IsMatch(Uri, "^OMEGA-128:\d+\.[A-Z0-9]+$") Then
-      Uri = "urn:mellelio:tag:" & Uri
+      Uri = UriPrefix & Uri
     End If
     If Regex.Match(Uri, UriRegexPatternTag).Success Then
       Dim FilterValue As OMEGA128.FilterValues
@@ -460,8 +460,8 @@ Public Class OMEGA128
 
     ' Rejects any encoding whose last byte is zero. Padding always goes in front, so a real serial
     ' ends in a character byte. Fourteen zero bytes give LastIndexOf = 13, and 13 + 1 = 14 throws.
-    Dim FirstZero As Integer = Array.LastIndexOf(EncodedSerialNumber, CByte(0))
-    If FirstZero + 1 = EncodedSerialNumber.Length Then
+    Dim LastZero As Integer = Array.LastIndexOf(EncodedSerialNumber, CByte(0))
+    If LastZero + 1 = EncodedSerialNumber.Length Then
       Throw New EPCFieldInvalidException(EncodingScheme, EPCField.Serial, EncodedSerialNumber, _
                                          "All Null values are not a valid Serial Number")
     End If

@@ -630,7 +630,7 @@ End Class
             ' Date keeps only the calendar day. A Scan_Date carrying 14:30 becomes midnight of
             ' the same day, so any time of day stored in Scan_Date is dropped before Scan_Time
             ' is considered.
-            Dim x As Date = Scan_Date.Date
+            Dim ScanDay As Date = Scan_Date.Date
             Try
                 ' The time of day of "19:13:45" or of the AM/PM form in the remarks,
                 ' "7:13:45 PM": both give 19 h 13 min 45 s. A Nothing Scan_Time throws
@@ -643,7 +643,7 @@ End Class
                 ' so a bad Scan_Time never escapes as an exception.
                 ts = New TimeSpan(CLng(Global.Support.ConstantPool.GetInt32(980)))
             End Try
-            Return x.Add(ts)
+            Return ScanDay.Add(ts)
         End Get
     End Property
     ''' <summary>
