@@ -1,10 +1,6 @@
 Namespace CabineTRACK_Mobile
 Public Class PrinterControl : Inherits RenleTro.Threading.ThreadManager
 
-    #Region " Declarations "
-
-
-#End Region
 
 #Region " Events "
 

@@ -5,154 +5,154 @@ Partial Class frmProcess
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me._mainMenu = New System.Windows.Forms.MainMenu
-        Me.FirstMenuItem = New System.Windows.Forms.MenuItem
-        Me.ProcessMenuEntry = New System.Windows.Forms.MenuItem
-        Me.PollTimer2 = New System.Windows.Forms.Timer
-        Me.StatusLabel = New System.Windows.Forms.Label
-        Me.ConnectionStatusLabel = New System.Windows.Forms.Label
-        Me.FirstButton = New System.Windows.Forms.Button
-        Me.ActionButton1 = New System.Windows.Forms.Button
-        Me.ActionButton2 = New System.Windows.Forms.Button
-        Me.StatusLabel2 = New System.Windows.Forms.Label
-        Me.PollTimer = New System.Windows.Forms.Timer
-        Me.ActionButton3 = New System.Windows.Forms.Button
-        Me.ActionButton4 = New System.Windows.Forms.Button
-        Me.ActionButton5 = New System.Windows.Forms.Button
-        Me.ReadTimer = New System.Windows.Forms.Timer
-        Me.ActionButton6 = New System.Windows.Forms.Button
-        Me.RefreshTimer3 = New System.Windows.Forms.Timer
-        Me.AlertPanel = New System.Windows.Forms.Panel
-        Me.AlertLabel = New System.Windows.Forms.Label
-        Me.AlertPanel.SuspendLayout()
+        Me.mnuExit = New System.Windows.Forms.MenuItem
+        Me.mnuClearScreen = New System.Windows.Forms.MenuItem
+        Me.tmrFlash = New System.Windows.Forms.Timer
+        Me.lblReaderStatus = New System.Windows.Forms.Label
+        Me.lblHostStatus = New System.Windows.Forms.Label
+        Me.btnRemake = New System.Windows.Forms.Button
+        Me.btnRework = New System.Windows.Forms.Button
+        Me.btnReject = New System.Windows.Forms.Button
+        Me.lblMsg = New System.Windows.Forms.Label
+        Me.tmrMsg = New System.Windows.Forms.Timer
+        Me.btnUpdate = New System.Windows.Forms.Button
+        Me.btnNext = New System.Windows.Forms.Button
+        Me.btnCancel = New System.Windows.Forms.Button
+        Me.tmrClearLastTag = New System.Windows.Forms.Timer
+        Me.btnPrint = New System.Windows.Forms.Button
+        Me.tmrErrorFlash = New System.Windows.Forms.Timer
+        Me.pnlErrorMsg = New System.Windows.Forms.Panel
+        Me.lblError = New System.Windows.Forms.Label
+        Me.pnlErrorMsg.SuspendLayout()
         Me.SuspendLayout()
         '
         '_mainMenu
         '
-        Me._mainMenu.MenuItems.Add(Me.FirstMenuItem)
-        Me._mainMenu.MenuItems.Add(Me.ProcessMenuEntry)
+        Me._mainMenu.MenuItems.Add(Me.mnuExit)
+        Me._mainMenu.MenuItems.Add(Me.mnuClearScreen)
         '
-        'FirstMenuItem
+        'mnuExit
         '
-        Me.FirstMenuItem.Text = App.Configuration.StringTable.GetString(1522)
+        Me.mnuExit.Text = App.Configuration.StringTable.GetString(1522)
         '
-        'ProcessMenuEntry
+        'mnuClearScreen
         '
-        Me.ProcessMenuEntry.Text = App.Configuration.StringTable.GetString(6756)
+        Me.mnuClearScreen.Text = App.Configuration.StringTable.GetString(6756)
         '
-        'PollTimer2
+        'tmrFlash
         '
-        Me.PollTimer2.Interval = App.Configuration.NumberTable.Literals(3652)
+        Me.tmrFlash.Interval = App.Configuration.NumberTable.Literals(3652)
         '
-        'StatusLabel
+        'lblReaderStatus
         '
-        Me.StatusLabel.BackColor = System.Drawing.Color.Red
-        Me.StatusLabel.Location = New System.Drawing.Point(App.Configuration.NumberTable.Literals(3656), App.Configuration.NumberTable.Literals(3660))
-        Me.StatusLabel.Name = App.Configuration.StringTable.GetString(1531)
-        Me.StatusLabel.Size = New System.Drawing.Size(App.Configuration.NumberTable.Literals(3664), App.Configuration.NumberTable.Literals(3668))
-        Me.StatusLabel.Text = App.Configuration.StringTable.GetString(1562)
-        Me.StatusLabel.TextAlign = CType(App.Configuration.NumberTable.Literals(3672), System.Drawing.ContentAlignment)
+        Me.lblReaderStatus.BackColor = System.Drawing.Color.Red
+        Me.lblReaderStatus.Location = New System.Drawing.Point(App.Configuration.NumberTable.Literals(3656), App.Configuration.NumberTable.Literals(3660))
+        Me.lblReaderStatus.Name = App.Configuration.StringTable.GetString(1531)
+        Me.lblReaderStatus.Size = New System.Drawing.Size(App.Configuration.NumberTable.Literals(3664), App.Configuration.NumberTable.Literals(3668))
+        Me.lblReaderStatus.Text = App.Configuration.StringTable.GetString(1562)
+        Me.lblReaderStatus.TextAlign = CType(App.Configuration.NumberTable.Literals(3672), System.Drawing.ContentAlignment)
         '
-        'ConnectionStatusLabel
+        'lblHostStatus
         '
-        Me.ConnectionStatusLabel.Location = New System.Drawing.Point(App.Configuration.NumberTable.Literals(3676), App.Configuration.NumberTable.Literals(3680))
-        Me.ConnectionStatusLabel.Name = App.Configuration.StringTable.GetString(1666)
-        Me.ConnectionStatusLabel.Size = New System.Drawing.Size(App.Configuration.NumberTable.Literals(3684), App.Configuration.NumberTable.Literals(3688))
-        Me.ConnectionStatusLabel.Text = App.Configuration.StringTable.GetString(6781)
+        Me.lblHostStatus.Location = New System.Drawing.Point(App.Configuration.NumberTable.Literals(3676), App.Configuration.NumberTable.Literals(3680))
+        Me.lblHostStatus.Name = App.Configuration.StringTable.GetString(1666)
+        Me.lblHostStatus.Size = New System.Drawing.Size(App.Configuration.NumberTable.Literals(3684), App.Configuration.NumberTable.Literals(3688))
+        Me.lblHostStatus.Text = App.Configuration.StringTable.GetString(6781)
         '
-        'FirstButton
+        'btnRemake
         '
-        Me.FirstButton.Location = New System.Drawing.Point(App.Configuration.NumberTable.Literals(3692), App.Configuration.NumberTable.Literals(3696))
-        Me.FirstButton.Name = App.Configuration.StringTable.GetString(6794)
-        Me.FirstButton.Size = New System.Drawing.Size(App.Configuration.NumberTable.Literals(3700), App.Configuration.NumberTable.Literals(3704))
-        Me.FirstButton.TabIndex = App.Configuration.NumberTable.Literals(3708)
-        Me.FirstButton.Text = App.Configuration.StringTable.GetString(6813)
+        Me.btnRemake.Location = New System.Drawing.Point(App.Configuration.NumberTable.Literals(3692), App.Configuration.NumberTable.Literals(3696))
+        Me.btnRemake.Name = App.Configuration.StringTable.GetString(6794)
+        Me.btnRemake.Size = New System.Drawing.Size(App.Configuration.NumberTable.Literals(3700), App.Configuration.NumberTable.Literals(3704))
+        Me.btnRemake.TabIndex = App.Configuration.NumberTable.Literals(3708)
+        Me.btnRemake.Text = App.Configuration.StringTable.GetString(6813)
         '
-        'ActionButton1
+        'btnRework
         '
-        Me.ActionButton1.Location = New System.Drawing.Point(App.Configuration.NumberTable.Literals(3712), App.Configuration.NumberTable.Literals(3716))
-        Me.ActionButton1.Name = App.Configuration.StringTable.GetString(6824)
-        Me.ActionButton1.Size = New System.Drawing.Size(App.Configuration.NumberTable.Literals(3720), App.Configuration.NumberTable.Literals(3724))
-        Me.ActionButton1.TabIndex = App.Configuration.NumberTable.Literals(3728)
-        Me.ActionButton1.Text = App.Configuration.StringTable.GetString(6843)
+        Me.btnRework.Location = New System.Drawing.Point(App.Configuration.NumberTable.Literals(3712), App.Configuration.NumberTable.Literals(3716))
+        Me.btnRework.Name = App.Configuration.StringTable.GetString(6824)
+        Me.btnRework.Size = New System.Drawing.Size(App.Configuration.NumberTable.Literals(3720), App.Configuration.NumberTable.Literals(3724))
+        Me.btnRework.TabIndex = App.Configuration.NumberTable.Literals(3728)
+        Me.btnRework.Text = App.Configuration.StringTable.GetString(6843)
         '
-        'ActionButton2
+        'btnReject
         '
-        Me.ActionButton2.Location = New System.Drawing.Point(App.Configuration.NumberTable.Literals(3732), App.Configuration.NumberTable.Literals(3736))
-        Me.ActionButton2.Name = App.Configuration.StringTable.GetString(6854)
-        Me.ActionButton2.Size = New System.Drawing.Size(App.Configuration.NumberTable.Literals(3740), App.Configuration.NumberTable.Literals(3744))
-        Me.ActionButton2.TabIndex = App.Configuration.NumberTable.Literals(3748)
-        Me.ActionButton2.Text = App.Configuration.StringTable.GetString(6873)
+        Me.btnReject.Location = New System.Drawing.Point(App.Configuration.NumberTable.Literals(3732), App.Configuration.NumberTable.Literals(3736))
+        Me.btnReject.Name = App.Configuration.StringTable.GetString(6854)
+        Me.btnReject.Size = New System.Drawing.Size(App.Configuration.NumberTable.Literals(3740), App.Configuration.NumberTable.Literals(3744))
+        Me.btnReject.TabIndex = App.Configuration.NumberTable.Literals(3748)
+        Me.btnReject.Text = App.Configuration.StringTable.GetString(6873)
         '
-        'StatusLabel2
+        'lblMsg
         '
-        Me.StatusLabel2.BackColor = System.Drawing.Color.Wheat
-        Me.StatusLabel2.Font = New System.Drawing.Font(App.Configuration.StringTable.GetString(713), App.Configuration.NumberTable.SingleLiterals(3752), CType(App.Configuration.NumberTable.Literals(3756), System.Drawing.FontStyle))
-        Me.StatusLabel2.Location = New System.Drawing.Point(App.Configuration.NumberTable.Literals(3760), App.Configuration.NumberTable.Literals(3764))
-        Me.StatusLabel2.Name = App.Configuration.StringTable.GetString(6884)
-        Me.StatusLabel2.Size = New System.Drawing.Size(App.Configuration.NumberTable.Literals(3768), App.Configuration.NumberTable.Literals(3772))
-        Me.StatusLabel2.Text = App.Configuration.StringTable.GetString(6897)
+        Me.lblMsg.BackColor = System.Drawing.Color.Wheat
+        Me.lblMsg.Font = New System.Drawing.Font(App.Configuration.StringTable.GetString(713), App.Configuration.NumberTable.SingleLiterals(3752), CType(App.Configuration.NumberTable.Literals(3756), System.Drawing.FontStyle))
+        Me.lblMsg.Location = New System.Drawing.Point(App.Configuration.NumberTable.Literals(3760), App.Configuration.NumberTable.Literals(3764))
+        Me.lblMsg.Name = App.Configuration.StringTable.GetString(6884)
+        Me.lblMsg.Size = New System.Drawing.Size(App.Configuration.NumberTable.Literals(3768), App.Configuration.NumberTable.Literals(3772))
+        Me.lblMsg.Text = App.Configuration.StringTable.GetString(6897)
         '
-        'PollTimer
+        'tmrMsg
         '
-        Me.PollTimer.Interval = App.Configuration.NumberTable.Literals(3776)
+        Me.tmrMsg.Interval = App.Configuration.NumberTable.Literals(3776)
         '
-        'ActionButton3
+        'btnUpdate
         '
-        Me.ActionButton3.Location = New System.Drawing.Point(App.Configuration.NumberTable.Literals(3780), App.Configuration.NumberTable.Literals(3784))
-        Me.ActionButton3.Name = App.Configuration.StringTable.GetString(6908)
-        Me.ActionButton3.Size = New System.Drawing.Size(App.Configuration.NumberTable.Literals(3788), App.Configuration.NumberTable.Literals(3792))
-        Me.ActionButton3.TabIndex = App.Configuration.NumberTable.Literals(3796)
-        Me.ActionButton3.Text = App.Configuration.StringTable.GetString(6927)
+        Me.btnUpdate.Location = New System.Drawing.Point(App.Configuration.NumberTable.Literals(3780), App.Configuration.NumberTable.Literals(3784))
+        Me.btnUpdate.Name = App.Configuration.StringTable.GetString(6908)
+        Me.btnUpdate.Size = New System.Drawing.Size(App.Configuration.NumberTable.Literals(3788), App.Configuration.NumberTable.Literals(3792))
+        Me.btnUpdate.TabIndex = App.Configuration.NumberTable.Literals(3796)
+        Me.btnUpdate.Text = App.Configuration.StringTable.GetString(6927)
         '
-        'ActionButton4
+        'btnNext
         '
-        Me.ActionButton4.Location = New System.Drawing.Point(App.Configuration.NumberTable.Literals(3800), App.Configuration.NumberTable.Literals(3804))
-        Me.ActionButton4.Name = App.Configuration.StringTable.GetString(6936)
-        Me.ActionButton4.Size = New System.Drawing.Size(App.Configuration.NumberTable.Literals(3808), App.Configuration.NumberTable.Literals(3812))
-        Me.ActionButton4.TabIndex = App.Configuration.NumberTable.Literals(3816)
-        Me.ActionButton4.Text = App.Configuration.StringTable.GetString(6951)
+        Me.btnNext.Location = New System.Drawing.Point(App.Configuration.NumberTable.Literals(3800), App.Configuration.NumberTable.Literals(3804))
+        Me.btnNext.Name = App.Configuration.StringTable.GetString(6936)
+        Me.btnNext.Size = New System.Drawing.Size(App.Configuration.NumberTable.Literals(3808), App.Configuration.NumberTable.Literals(3812))
+        Me.btnNext.TabIndex = App.Configuration.NumberTable.Literals(3816)
+        Me.btnNext.Text = App.Configuration.StringTable.GetString(6951)
         '
-        'ActionButton5
+        'btnCancel
         '
-        Me.ActionButton5.Location = New System.Drawing.Point(App.Configuration.NumberTable.Literals(3820), App.Configuration.NumberTable.Literals(3824))
-        Me.ActionButton5.Name = App.Configuration.StringTable.GetString(6960)
-        Me.ActionButton5.Size = New System.Drawing.Size(App.Configuration.NumberTable.Literals(3828), App.Configuration.NumberTable.Literals(3832))
-        Me.ActionButton5.TabIndex = App.Configuration.NumberTable.Literals(3836)
-        Me.ActionButton5.Text = App.Configuration.StringTable.GetString(6979)
+        Me.btnCancel.Location = New System.Drawing.Point(App.Configuration.NumberTable.Literals(3820), App.Configuration.NumberTable.Literals(3824))
+        Me.btnCancel.Name = App.Configuration.StringTable.GetString(6960)
+        Me.btnCancel.Size = New System.Drawing.Size(App.Configuration.NumberTable.Literals(3828), App.Configuration.NumberTable.Literals(3832))
+        Me.btnCancel.TabIndex = App.Configuration.NumberTable.Literals(3836)
+        Me.btnCancel.Text = App.Configuration.StringTable.GetString(6979)
         '
-        'ReadTimer
+        'tmrClearLastTag
         '
-        Me.ReadTimer.Interval = App.Configuration.NumberTable.Literals(3840)
+        Me.tmrClearLastTag.Interval = App.Configuration.NumberTable.Literals(3840)
         '
-        'ActionButton6
+        'btnPrint
         '
-        Me.ActionButton6.Location = New System.Drawing.Point(App.Configuration.NumberTable.Literals(3844), App.Configuration.NumberTable.Literals(3848))
-        Me.ActionButton6.Name = App.Configuration.StringTable.GetString(4415)
-        Me.ActionButton6.Size = New System.Drawing.Size(App.Configuration.NumberTable.Literals(3852), App.Configuration.NumberTable.Literals(3856))
-        Me.ActionButton6.TabIndex = App.Configuration.NumberTable.Literals(3860)
-        Me.ActionButton6.Text = App.Configuration.StringTable.GetString(5936)
+        Me.btnPrint.Location = New System.Drawing.Point(App.Configuration.NumberTable.Literals(3844), App.Configuration.NumberTable.Literals(3848))
+        Me.btnPrint.Name = App.Configuration.StringTable.GetString(4415)
+        Me.btnPrint.Size = New System.Drawing.Size(App.Configuration.NumberTable.Literals(3852), App.Configuration.NumberTable.Literals(3856))
+        Me.btnPrint.TabIndex = App.Configuration.NumberTable.Literals(3860)
+        Me.btnPrint.Text = App.Configuration.StringTable.GetString(5936)
         '
-        'RefreshTimer3
+        'tmrErrorFlash
         '
-        Me.RefreshTimer3.Interval = App.Configuration.NumberTable.Literals(3864)
+        Me.tmrErrorFlash.Interval = App.Configuration.NumberTable.Literals(3864)
         '
-        'AlertPanel
+        'pnlErrorMsg
         '
-        Me.AlertPanel.BackColor = System.Drawing.Color.Red
-        Me.AlertPanel.Controls.Add(Me.AlertLabel)
-        Me.AlertPanel.Location = New System.Drawing.Point(App.Configuration.NumberTable.Literals(3868), App.Configuration.NumberTable.Literals(3872))
-        Me.AlertPanel.Name = App.Configuration.StringTable.GetString(6992)
-        Me.AlertPanel.Size = New System.Drawing.Size(App.Configuration.NumberTable.Literals(3876), App.Configuration.NumberTable.Literals(3880))
+        Me.pnlErrorMsg.BackColor = System.Drawing.Color.Red
+        Me.pnlErrorMsg.Controls.Add(Me.lblError)
+        Me.pnlErrorMsg.Location = New System.Drawing.Point(App.Configuration.NumberTable.Literals(3868), App.Configuration.NumberTable.Literals(3872))
+        Me.pnlErrorMsg.Name = App.Configuration.StringTable.GetString(6992)
+        Me.pnlErrorMsg.Size = New System.Drawing.Size(App.Configuration.NumberTable.Literals(3876), App.Configuration.NumberTable.Literals(3880))
         '
-        'AlertLabel
+        'lblError
         '
-        Me.AlertLabel.Font = New System.Drawing.Font(App.Configuration.StringTable.GetString(713), App.Configuration.NumberTable.SingleLiterals(3884), CType(App.Configuration.NumberTable.Literals(3888), System.Drawing.FontStyle))
-        Me.AlertLabel.ForeColor = System.Drawing.Color.White
-        Me.AlertLabel.Location = New System.Drawing.Point(App.Configuration.NumberTable.Literals(3892), App.Configuration.NumberTable.Literals(3896))
-        Me.AlertLabel.Name = App.Configuration.StringTable.GetString(7015)
-        Me.AlertLabel.Size = New System.Drawing.Size(App.Configuration.NumberTable.Literals(3900), App.Configuration.NumberTable.Literals(3904))
-        Me.AlertLabel.Text = App.Configuration.StringTable.GetString(820)
-        Me.AlertLabel.TextAlign = CType(App.Configuration.NumberTable.Literals(3908), System.Drawing.ContentAlignment)
+        Me.lblError.Font = New System.Drawing.Font(App.Configuration.StringTable.GetString(713), App.Configuration.NumberTable.SingleLiterals(3884), CType(App.Configuration.NumberTable.Literals(3888), System.Drawing.FontStyle))
+        Me.lblError.ForeColor = System.Drawing.Color.White
+        Me.lblError.Location = New System.Drawing.Point(App.Configuration.NumberTable.Literals(3892), App.Configuration.NumberTable.Literals(3896))
+        Me.lblError.Name = App.Configuration.StringTable.GetString(7015)
+        Me.lblError.Size = New System.Drawing.Size(App.Configuration.NumberTable.Literals(3900), App.Configuration.NumberTable.Literals(3904))
+        Me.lblError.Text = App.Configuration.StringTable.GetString(820)
+        Me.lblError.TextAlign = CType(App.Configuration.NumberTable.Literals(3908), System.Drawing.ContentAlignment)
         '
         'frmProcess
         '
@@ -160,31 +160,25 @@ Partial Class frmProcess
         Me.AutoScaleMode = CType(App.Configuration.NumberTable.Literals(3920), System.Windows.Forms.AutoScaleMode)
         Me.AutoScroll = App.Configuration.NumberTable.Literals(3924) <> 0
         Me.ClientSize = New System.Drawing.Size(App.Configuration.NumberTable.Literals(3928), App.Configuration.NumberTable.Literals(3932))
-        Me.Controls.Add(Me.AlertPanel)
-        Me.Controls.Add(Me.ActionButton6)
-        Me.Controls.Add(Me.ActionButton5)
-        Me.Controls.Add(Me.ActionButton4)
-        Me.Controls.Add(Me.ActionButton3)
-        Me.Controls.Add(Me.StatusLabel2)
-        Me.Controls.Add(Me.ActionButton2)
-        Me.Controls.Add(Me.ActionButton1)
-        Me.Controls.Add(Me.FirstButton)
-        Me.Controls.Add(Me.ConnectionStatusLabel)
-        Me.Controls.Add(Me.StatusLabel)
+        Me.Controls.Add(Me.pnlErrorMsg)
+        Me.Controls.Add(Me.btnPrint)
+        Me.Controls.Add(Me.btnCancel)
+        Me.Controls.Add(Me.btnNext)
+        Me.Controls.Add(Me.btnUpdate)
+        Me.Controls.Add(Me.lblMsg)
+        Me.Controls.Add(Me.btnReject)
+        Me.Controls.Add(Me.btnRework)
+        Me.Controls.Add(Me.btnRemake)
+        Me.Controls.Add(Me.lblHostStatus)
+        Me.Controls.Add(Me.lblReaderStatus)
         Me.Location = New System.Drawing.Point(App.Configuration.NumberTable.Literals(3936), App.Configuration.NumberTable.Literals(3940))
         Me.Menu = Me._mainMenu
         Me.Name = App.Configuration.StringTable.GetString(7032)
         Me.Tag = App.Configuration.StringTable.GetString(7053)
         Me.Text = App.Configuration.StringTable.GetString(7076)
-        Me.AlertPanel.ResumeLayout(App.Configuration.NumberTable.Literals(3944) <> 0)
+        Me.pnlErrorMsg.ResumeLayout(App.Configuration.NumberTable.Literals(3944) <> 0)
         Me.ResumeLayout(App.Configuration.NumberTable.Literals(3948) <> 0)
 
     End Sub
-
-    Friend WithEvents PollTimer2 As System.Windows.Forms.Timer
-    Friend WithEvents StatusLabel As System.Windows.Forms.Label
-    Friend WithEvents ConnectionStatusLabel As System.Windows.Forms.Label
-    Friend WithEvents FirstMenuItem As System.Windows.Forms.MenuItem
-    Friend WithEvents FirstButton As System.Windows.Forms.Button
 End Class
 End Namespace

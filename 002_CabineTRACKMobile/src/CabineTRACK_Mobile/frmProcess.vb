@@ -74,11 +74,11 @@ Namespace CabineTRACK_Mobile
         ''' Any nonzero table value turns a flag on. The flag is read once, when the form is
         ''' created, so later changes to the table do not reach an open form.
         ''' </summary>
-        Private _featureFlagOne As Boolean = App.Configuration.NumberTable.Literals(5716) <> 0
+        Private _stationEnabled As Boolean = App.Configuration.NumberTable.Literals(5716) <> 0
         Private _llrpControl As LLRPControl
-        Private _featureFlagTwo As Boolean = App.Configuration.NumberTable.Literals(5720) <> 0
-        Private _featureFlagThree As Boolean = App.Configuration.NumberTable.Literals(5724) <> 0
-        Private _featureFlagFour As Boolean = App.Configuration.NumberTable.Literals(5728) <> 0
+        Private _isReadingTag As Boolean = App.Configuration.NumberTable.Literals(5720) <> 0
+        Private _readerConnected As Boolean = App.Configuration.NumberTable.Literals(5724) <> 0
+        Private _triggerPressed As Boolean = App.Configuration.NumberTable.Literals(5728) <> 0
         Private _pendingTag As String = String.Empty
         ''' <summary>
         ''' The configured count is the element count: VB array bounds are upper indices, so a value
@@ -96,12 +96,12 @@ Namespace CabineTRACK_Mobile
         ''' <summary>
         ''' Stays Nothing until a tag is held. Callers must check for Nothing before using it.
         ''' </summary>
-        Private _pendingTag2 As RenleTro.CabineTRACK.Omega.OMEGA128 = Nothing
-        Private _firstText As String = String.Empty
+        Private _pendingOmegaTag As RenleTro.CabineTRACK.Omega.OMEGA128 = Nothing
+        Private _pendingTid As String = String.Empty
         Private _pendingAction As String = String.Empty
-        Private _filterText As String = String.Empty
-        Private _primarySound As System.Media.SoundPlayer
-        Private _secondarySound As System.Media.SoundPlayer
+        Private _lastTid As String = String.Empty
+        Private _tagReadSound As System.Media.SoundPlayer
+        Private _tagObservedSound As System.Media.SoundPlayer
         Private _alertSound As System.Media.SoundPlayer
 
         ''' <summary>

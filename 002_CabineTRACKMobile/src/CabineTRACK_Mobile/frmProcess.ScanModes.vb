@@ -7,9 +7,6 @@ Namespace CabineTRACK_Mobile
 Partial Public Class frmProcess
     Inherits System.Windows.Forms.Form
 
-#Region " Private Data Members "
-
-#End Region
 
 #Region " Buttons/Menu Item Handlers "
 
@@ -38,7 +35,7 @@ Partial Public Class frmProcess
         End Try
     End Sub
 
-    Private Sub RunInspectionMode(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FirstButton.Click
+    Private Sub RunInspectionMode(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRemake.Click
         ' Tag must hold a format string; {0} receives the report prefix, so "Station {0}" with
         ' prefix "QC1" gives "Station QC1 - Inspection".
         Me.Text = String.Format(Me.Tag.ToString(), LabelPrinting.ReportPrefix) & " - Inspection"
@@ -48,10 +45,10 @@ Partial Public Class frmProcess
 
         'button client
         LabelPrinting.CurrentAction = LabelPrinting.ScanAction.Remake
-        StatusLabel2.Text = "Scan tag for inspection..."
+        lblMsg.Text = "Scan tag for inspection..."
     End Sub
 
-    Private Sub RunReworkMode(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ActionButton1.Click
+    Private Sub RunReworkMode(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRework.Click
         Me.Text = String.Format(Me.Tag.ToString(), LabelPrinting.ReportPrefix) & " - Rework"
 
         'clear old text and set process buttons
@@ -59,10 +56,10 @@ Partial Public Class frmProcess
 
         'button client
         LabelPrinting.CurrentAction = LabelPrinting.ScanAction.Rework
-        StatusLabel2.Text = "Scan tag for rework..."
+        lblMsg.Text = "Scan tag for rework..."
     End Sub
 
-    Private Sub RunReleaseMode(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ActionButton2.Click
+    Private Sub RunReleaseMode(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnReject.Click
         Me.Text = String.Format(Me.Tag.ToString(), LabelPrinting.ReportPrefix) & " - Release"
 
         'clear old text and set process buttons
@@ -70,7 +67,7 @@ Partial Public Class frmProcess
 
         'button client
         LabelPrinting.CurrentAction = LabelPrinting.ScanAction.Reject
-        StatusLabel2.Text = "Scan tag for release..."
+        lblMsg.Text = "Scan tag for release..."
     End Sub
 
 #End Region
@@ -150,7 +147,7 @@ Partial Public Class frmProcess
                     ' Accepting the prefilled default is refused and the prompt shows again, so
                     ' the inspector must type a code.
                     If (inspectorCode = gcProcess_Result_Comfirm) Then
-                        Dim msg = MsgBox("Inspector code has NOT confirmed. Please enter your correct code to confirm.", MsgBoxStyle.Exclamation, "Confirmation failed!")
+                        MsgBox("Inspector code has NOT confirmed. Please enter your correct code to confirm.", MsgBoxStyle.Exclamation, "Confirmation failed!")
                     Else
                         loginErr = True
                         'find user code record
@@ -185,7 +182,7 @@ Partial Public Class frmProcess
         Return result
     End Function
 
-    Private Sub ShowReasonWhyDialog(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ActionButton4.Click
+    Private Sub ShowReasonWhyDialog(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnNext.Click
         Dim abort As Boolean
         Dim loop_done As Boolean = False
         Dim formResult As DialogResult
@@ -207,7 +204,7 @@ Partial Public Class frmProcess
                         ' is returned. This reason is refused for the laminate door style and the
                         ' dialog shows again.
                         If (_reworkReason.Why = ReasonCodeTransitionRows.DoorStyleWaslayoutSection And _dailyRecord.Door_Style = gcModuleData_Value_LaminateDoorStyle) Then
-                            Dim msg = MsgBox("No problem code selected!!. After assigning correct door style please continue.", MsgBoxStyle.Exclamation, "General Error...")
+                            MsgBox("No problem code selected!!. After assigning correct door style please continue.", MsgBoxStyle.Exclamation, "General Error...")
 
                         Else
                             loop_done = True
@@ -230,7 +227,7 @@ Partial Public Class frmProcess
                 ElseIf loop_done Then
                     ShowActionButtons()
                     ArrangeNavButtons()
-                    StatusLabel2.Text = "Mode: " & LabelPrinting.CurrentAction.ToString() & " - Reason: " & _reworkReason.Why.ToString()
+                    lblMsg.Text = "Mode: " & LabelPrinting.CurrentAction.ToString() & " - Reason: " & _reworkReason.Why.ToString()
                 End If
             End While
 

@@ -71,8 +71,8 @@ Partial Public Class frmProcess
 
             ' The timers are set before the reader is touched; the Sleep loop below runs on the UI
             ' thread, so no timer tick can run while it waits.
-            PollTimer.Enabled = NumberTable.Literals(3956) <> 0
-            PollTimer2.Enabled = NumberTable.Literals(3960) <> 0
+            tmrMsg.Enabled = NumberTable.Literals(3956) <> 0
+            tmrFlash.Enabled = NumberTable.Literals(3960) <> 0
 
             If _llrpControl IsNot Nothing Then
 
@@ -181,15 +181,15 @@ Partial Public Class frmProcess
             ' the reader starts.
             _antennaEnabled = GlobalFunctions.GetAntennaPositionsFromString(My.Settings.EnabledAntennas)
 
-            StatusLabel.BackColor = Color.Red
-            StatusLabel.ForeColor = Color.White
+            lblReaderStatus.BackColor = Color.Red
+            lblReaderStatus.ForeColor = Color.White
 
             ' If StartReader throws, the Catch is reached before the sound players are built and
             ' ResetScreen runs, so all three players stay Nothing.
             StartReader()
 
-            _primarySound = New SoundPlayer(Path.Combine(LabelPrinting.GetDirectoryPath(), StringTable.GetString(2053)))
-            _secondarySound = New SoundPlayer(Path.Combine(LabelPrinting.GetDirectoryPath(), StringTable.GetString(7146)))
+            _tagReadSound = New SoundPlayer(Path.Combine(LabelPrinting.GetDirectoryPath(), StringTable.GetString(2053)))
+            _tagObservedSound = New SoundPlayer(Path.Combine(LabelPrinting.GetDirectoryPath(), StringTable.GetString(7146)))
             _alertSound = New SoundPlayer(Path.Combine(LabelPrinting.GetDirectoryPath(), StringTable.GetString(7173)))
             ResetScreen()
 

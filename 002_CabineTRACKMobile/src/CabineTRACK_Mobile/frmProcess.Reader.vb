@@ -13,9 +13,6 @@ Namespace CabineTRACK_Mobile
 Partial Public Class frmProcess
     Inherits System.Windows.Forms.Form
 
-#Region " Fields "
-
-#End Region ' Fields
 
 #Region " AddCaptionLabel / AddFieldLabel "
 
@@ -35,7 +32,7 @@ Partial Public Class frmProcess
 
                 ' Rows start below the two status labels and are 30 px apart. Row 1 sits right
                 ' under them; row 3 is 60 px lower.
-                .Top = (nRow - 1) * 30 + ConnectionStatusLabel.Height + StatusLabel2.Height
+                .Top = (nRow - 1) * 30 + lblHostStatus.Height + lblMsg.Height
             End With
 
         Catch ex As Exception
@@ -51,7 +48,7 @@ Partial Public Class frmProcess
                 .Font = New Drawing.Font(gControlFontName, 9, FontStyle.Regular)
                 .Left = nLeft + 5
                 ' Field rows are 20 px apart, so they do not line up with the 30 px caption rows.
-                .Top = (nRow - 1) * 20 + ConnectionStatusLabel.Height + StatusLabel2.Height
+                .Top = (nRow - 1) * 20 + lblHostStatus.Height + lblMsg.Height
                 .Text = gEmptyString
                 ' The label stretches to 2 px short of the form's right edge, starting 5 px right
                 ' of nLeft.
@@ -78,21 +75,21 @@ Partial Public Class frmProcess
 
             '..Set the display status.
             Dim sConnectionStatus As String = String.Format(gStatusFormat, If(cHostStatus, gConnected, gNotConnected))
-            ConnectionStatusLabel.Text = sConnectionStatus
-            ConnectionStatusLabel.ForeColor = If(cHostStatus, Drawing.Color.Black, Drawing.Color.White)
-            ConnectionStatusLabel.BackColor = If(cHostStatus, Drawing.Color.LimeGreen, Drawing.Color.Red)
+            lblHostStatus.Text = sConnectionStatus
+            lblHostStatus.ForeColor = If(cHostStatus, Drawing.Color.Black, Drawing.Color.White)
+            lblHostStatus.BackColor = If(cHostStatus, Drawing.Color.LimeGreen, Drawing.Color.Red)
 
             '..Update the host with device status.
             If _hostControl IsNot Nothing Then
                 ' The station flag sent to the host is true only when the reader
-                ' (_featureFlagThree) and the host are both connected.
-                If _featureFlagThree = True And _hostControl.IsConnected = True Then
-                    _featureFlagOne = True
+                ' (_readerConnected) and the host are both connected.
+                If _readerConnected = True And _hostControl.IsConnected = True Then
+                    _stationEnabled = True
                 Else
-                    _featureFlagOne = False
+                    _stationEnabled = False
                 End If
 
-                Dim bStationStatus As Boolean = _hostControl.SetStationStatus(_featureFlagOne, _hostControl.IsConnected, _featureFlagThree)
+                _hostControl.SetStationStatus(_stationEnabled, _hostControl.IsConnected, _readerConnected)
             End If
 
         Catch ex As Exception
@@ -111,7 +108,7 @@ Partial Public Class frmProcess
                 Case TriggerState.Pressed
                     ' Set before the reader check, so it is true on any press even when no reader
                     ' exists.
-                    _featureFlagFour = True
+                    _triggerPressed = True
 
                     If _llrpControl IsNot Nothing Then
 
@@ -135,7 +132,7 @@ Partial Public Class frmProcess
                     End If
 
                     ' Cleared on every release, whether or not a reader exists.
-                    _featureFlagFour = False
+                    _triggerPressed = False
 
             End Select
 
@@ -181,7 +178,7 @@ Partial Public Class frmProcess
             If _llrpControl IsNot Nothing Then
                 ' Blocks for up to 5000 ms. Handlers stay attached until shutdown returns, so
                 ' status changes raised during shutdown still reach the display.
-                Dim wait As Boolean = _llrpControl.ShutdownWithWait(5000)
+                _llrpControl.ShutdownWithWait(5000)
 
                 '..Remove RP event handlers.
                 RemoveHandler _llrpControl.ConnectionStatusChanged, AddressOf OnConnectionStatusChanged
@@ -209,17 +206,17 @@ Partial Public Class frmProcess
             End If
 
             If isConnected Then
-                _featureFlagThree = True
+                _readerConnected = True
 
                 '..Set the display status.
-                StatusLabel.BackColor = Drawing.Color.LimeGreen
-                StatusLabel.ForeColor = Drawing.Color.Black
+                lblReaderStatus.BackColor = Drawing.Color.LimeGreen
+                lblReaderStatus.ForeColor = Drawing.Color.Black
             Else
-                _featureFlagThree = False
+                _readerConnected = False
 
                 '..Set the display status.
-                StatusLabel.BackColor = Drawing.Color.Red
-                StatusLabel.ForeColor = Drawing.Color.White
+                lblReaderStatus.BackColor = Drawing.Color.Red
+                lblReaderStatus.ForeColor = Drawing.Color.White
             End If
 
             '..Update the host for any device and station status changes.

@@ -6,17 +6,14 @@ Namespace CabineTRACK_Mobile
 Partial Public Class frmProcess
    Inherits System.Windows.Forms.Form
 
-#Region " Fields "
-
-#End Region 'Fields
 
 ''' <summary>
-''' Puts ActionButton4 and ActionButton5 on one row at Top 243, at Left 3 and Left 172. At width 65
+''' Puts btnNext and btnCancel on one row at Top 243, at Left 3 and Left 172. At width 65
 ''' each, the row spans 3–68 and 172–237.
 ''' </summary>
 Private Sub ArrangeButtons()
    Try
-      With ActionButton4
+      With btnNext
          .Height = 22
          .Width = 65
          .Top = 243
@@ -25,7 +22,7 @@ Private Sub ArrangeButtons()
          .BringToFront()
       End With
 
-      With ActionButton5
+      With btnCancel
          .Height = 22
          .Width = 65
          .Top = 243
@@ -41,11 +38,11 @@ End Sub
 
 Private Sub ShowActionButtons()
    Try
-      ActionButton4.Visible = True
-      ActionButton4.BringToFront()
+      btnNext.Visible = True
+      btnNext.BringToFront()
 
-      ActionButton5.Visible = True
-      ActionButton5.BringToFront()
+      btnCancel.Visible = True
+      btnCancel.BringToFront()
    Catch ex As Exception
       AppLogger.LogMsgUncond(LogLevel.TRACE, "{0}.{1}(): {2}", Me.Name, "ShowBackspace", ex.ToString)
       Return
@@ -53,12 +50,12 @@ Private Sub ShowActionButtons()
 End Sub
 
 ''' <summary>
-''' ActionButton3 takes the same spot as ActionButton4 (Left 3, Top 243). Whichever was brought to
+''' btnUpdate takes the same spot as btnNext (Left 3, Top 243). Whichever was brought to
 ''' front last sits on top if both are visible.
 ''' </summary>
 Private Sub ArrangeNavButtons()
    Try
-      With ActionButton3
+      With btnUpdate
          .Height = 22
          .Width = 65
          .Top = 243
@@ -67,7 +64,7 @@ Private Sub ArrangeNavButtons()
          .BringToFront()
       End With
 
-      With ActionButton5
+      With btnCancel
          .Height = 22
          .Width = 65
          .Top = 243
@@ -83,8 +80,8 @@ End Sub
 
 Private Sub ShowPrintButtons()
    Try
-      ActionButton6.Visible = True
-      ActionButton5.Visible = True
+      btnPrint.Visible = True
+      btnCancel.Visible = True
    Catch ex As Exception
       AppLogger.LogMsgUncond(LogLevel.TRACE, "{0}.{1}(): {2}", Me.Name, "ShowRTMsOrCRs", ex.ToString)
       Return
@@ -93,8 +90,8 @@ End Sub
 
 Private Sub ShowNavButtons()
    Try
-      ActionButton3.Visible = True
-      ActionButton5.Visible = True
+      btnUpdate.Visible = True
+      btnCancel.Visible = True
    Catch ex As Exception
       AppLogger.LogMsgUncond(LogLevel.TRACE, "{0}.{1}(): {2}", Me.Name, "ShowCRcontrols", ex.ToString)
       Return
@@ -115,40 +112,40 @@ End Sub
 ''' <summary>
 ''' Restores the red and white alert colours so the next alert starts from the same look.
 ''' </summary>
-Private Sub ResetAlert(ByVal sender As Object, ByVal e As EventArgs) Handles PollTimer.Tick
-   StatusLabel2.Text = String.Empty
-   AlertPanel.Visible = False
-   AlertPanel.BackColor = Color.Red
-   AlertLabel.ForeColor = Color.White
-   AlertLabel.Text = String.Empty
-   ' Disabling here makes each start of PollTimer clear the alert only once.
-   PollTimer.Enabled = False
+Private Sub ResetAlert(ByVal sender As Object, ByVal e As EventArgs) Handles tmrMsg.Tick
+   lblMsg.Text = String.Empty
+   pnlErrorMsg.Visible = False
+   pnlErrorMsg.BackColor = Color.Red
+   lblError.ForeColor = Color.White
+   lblError.Text = String.Empty
+   ' Disabling here makes each start of tmrMsg clear the alert only once.
+   tmrMsg.Enabled = False
    ResetScreen()
 End Sub
 
-Private Sub ClearSearch(ByVal sender As Object, ByVal e As EventArgs) Handles ActionButton5.Click
-   _filterText = String.Empty
+Private Sub ClearSearch(ByVal sender As Object, ByVal e As EventArgs) Handles btnCancel.Click
+   _lastTid = String.Empty
    ResetScreen()
 End Sub
 
-Private Sub ResetFilter(ByVal sender As Object, ByVal e As EventArgs) Handles ProcessMenuEntry.Click
-   _filterText = String.Empty
+Private Sub ResetFilter(ByVal sender As Object, ByVal e As EventArgs) Handles mnuClearScreen.Click
+   _lastTid = String.Empty
    ResetScreen()
 End Sub
 
-Private Sub CloseForm(ByVal sender As Object, ByVal e As EventArgs) Handles FirstMenuItem.Click
+Private Sub CloseForm(ByVal sender As Object, ByVal e As EventArgs) Handles mnuExit.Click
    Close()
 End Sub
 
 ''' <summary>
 ''' One-shot: clears the filter once per start but does not refresh the screen, unlike ClearSearch.
 ''' </summary>
-Private Sub ToggleReadTimer(ByVal sender As Object, ByVal e As EventArgs) Handles ReadTimer.Tick
-   _filterText = String.Empty
-   ReadTimer.Enabled = False
+Private Sub ToggleReadTimer(ByVal sender As Object, ByVal e As EventArgs) Handles tmrClearLastTag.Tick
+   _lastTid = String.Empty
+   tmrClearLastTag.Enabled = False
 End Sub
 
-Private Sub PrintRecord(ByVal sender As Object, ByVal e As EventArgs) Handles ActionButton6.Click
+Private Sub PrintRecord(ByVal sender As Object, ByVal e As EventArgs) Handles btnPrint.Click
    Try
       ' ShowDialog is modal, so the form is disposed and ResetScreen runs only after the dialog
       ' closes.

@@ -7,25 +7,11 @@ Namespace CabineTRACK_Mobile
     Partial Public Class frmProcess
         Inherits System.Windows.Forms.Form
 
-#Region " Windows Form Designer generated code "
-
-#End Region
 
 
-#Region " Variables "
 
-#End Region
 
-#Region " Daily Tasks "
-#End Region
 
-#Region " Rework / Reject "
-
-#End Region
-
-#Region " Specific - Process "
-
-#End Region
 
 
 #Region " Methods - Process "
@@ -37,12 +23,12 @@ Namespace CabineTRACK_Mobile
         Private Sub ProcessTagRead(ByVal r As OMEGA128, ByVal tid As String)
             Dim TagObs As TagObservation
             Try
-                TagObs = New TagObservation(Now, CType(r, EPCEncoding), _
+                TagObs = New TagObservation(Now, r, _
                                             LabelPrinting.CurrentStation.StationNum, tid, 0, 0, _
-                                            CType(TagObservation.ObservationType.Visibility, TagObservation.ObservationType))
+                                            TagObservation.ObservationType.Visibility)
                 If _hostControl.LogTagObservation(TagObs) = True Then
-                    StatusLabel2.Text = "Tag Observed"
-                    _secondarySound.Play()
+                    lblMsg.Text = "Tag Observed"
+                    _tagObservedSound.Play()
                     Application.DoEvents()
                     AppLogger.LogMsg(LogLevel.Info, "{0}: {1} - {2}", Name, "Exception occured {0}", "Tag observed into " & LabelPrinting.CurrentStation.StationPrinter.Trim())
                     If LabelPrinting.CurrentStation.StationPrinter.Trim() <> String.Empty Then
@@ -52,15 +38,15 @@ Namespace CabineTRACK_Mobile
                         LabelPrintJob.ActiveStation = LabelPrinting.CurrentStation
                         LabelPrintJob.CurrentRecord = _dailyRecord
                         ' Only a False result shows the "Send to" alert with nextStation and
-                        ' starts PollTimer. A True result reports that there is no routing
+                        ' starts tmrMsg. A True result reports that there is no routing
                         ' information.
                         If LabelPrintJob.PrintLabel(nextStation) = False Then
-                            AlertLabel.Text = String.Format("Send to {0} from {1}", nextStation, _currentTag.SerialNumber)
-                            AlertPanel.Visible = True
-                            PollTimer.Enabled = True
-                            StatusLabel2.Text = "Ready for Scan"
+                            lblError.Text = String.Format("Send to {0} from {1}", nextStation, _currentTag.SerialNumber)
+                            pnlErrorMsg.Visible = True
+                            tmrMsg.Enabled = True
+                            lblMsg.Text = "Ready for Scan"
                         Else
-                            StatusLabel2.Text = "No routing information"
+                            lblMsg.Text = "No routing information"
                         End If
                         ' DoEvents lets the alert and status text repaint before Sleep blocks the
                         ' UI thread for _clearScrnDisplay milliseconds.
@@ -74,7 +60,7 @@ Namespace CabineTRACK_Mobile
                 Else
                     ' On failure the screen is not reset, and the OK/Cancel choice is not acted
                     ' on.
-                    Dim res As MsgBoxResult = MsgBox("Failed to process scan " & _hostControl.LastErrorMessage, MsgBoxStyle.OkCancel, "Error")
+                    MsgBox("Failed to process scan " & _hostControl.LastErrorMessage, MsgBoxStyle.OkCancel, "Error")
                 End If
             Catch ex As Exception
                 AppLogger.LogMsgUncond(LogLevel.Error, "{0}: {1} {2}", Name, "Exception occured {0}", ex.ToString())
@@ -83,10 +69,10 @@ Namespace CabineTRACK_Mobile
         End Sub
 
         ''' <summary>
-        ''' This logs the pending rework, reject or remake action against _pendingTag2, using
-        ''' _firstText as the tag id.
+        ''' This logs the pending rework, reject or remake action against _pendingOmegaTag, using
+        ''' _pendingTid as the tag id.
         ''' </summary>
-        Private Sub OnObservationButtonClick(ByVal sender As Object, ByVal e As EventArgs) Handles ActionButton3.Click
+        Private Sub OnObservationButtonClick(ByVal sender As Object, ByVal e As EventArgs) Handles btnUpdate.Click
             Try
                 Dim obsType As TagObservation.ObservationType = TagObservation.ObservationType.Visibility
 
@@ -101,8 +87,8 @@ Namespace CabineTRACK_Mobile
                 End If
 
                 Dim TagObs As TagObservation
-                TagObs = New TagObservation(Now, CType(_pendingTag2, EPCEncoding), _
-                                            LabelPrinting.CurrentStation.StationNum, _firstText, 0, 0, _
+                TagObs = New TagObservation(Now, _pendingOmegaTag, _
+                                            LabelPrinting.CurrentStation.StationNum, _pendingTid, 0, 0, _
                                             obsType)
                 ' The reason code is set only when a rework reason has been chosen. Otherwise the
                 ' observation keeps its default.
@@ -110,12 +96,12 @@ Namespace CabineTRACK_Mobile
                     TagObs.ReasonCode = _reworkReason.Why
                 End If
                 If _hostControl.LogTagObservation(TagObs) = True Then
-                    StatusLabel2.Text = "Tag Observed"
-                    _secondarySound.Play()
+                    lblMsg.Text = "Tag Observed"
+                    _tagObservedSound.Play()
                     Application.DoEvents()
                     System.Threading.Thread.Sleep(_clearScrnDisplay)
                 Else
-                    Dim res As MsgBoxResult = MsgBox("Failed to process scan.", MsgBoxStyle.Exclamation, "Error")
+                    MsgBox("Failed to process scan.", MsgBoxStyle.Exclamation, "Error")
                     _alertSound.Play()
                     Application.DoEvents()
                 End If
@@ -136,10 +122,9 @@ Namespace CabineTRACK_Mobile
                         ' rest of the fields.
                         Try
 
-                            ' Here & binds tighter than =, so this tests Name = "txt_" & x. Only
-                            ' direct children of the form are searched, not controls inside
+                            ' Only direct children of the form are searched, not controls inside
                             ' panels.
-                            If ctrl1.Name = "txt_" & x = True Then
+                            If ctrl1.Name = gcLabel_ID_Prefix & x Then
                                 ctrl1.Text = New clsRFID_Daily.Cmds().GetValue(x, _dailyRecord)
                                 ' The width allows 15 pixels per character, so a 10-character
                                 ' value gives 150. An empty value gives a width of 0.
@@ -162,37 +147,37 @@ Namespace CabineTRACK_Mobile
                 ' set reappear. With no current station, the buttons keep their previous
                 ' visibility.
                 If Not LabelPrinting.CurrentStation Is Nothing Then
-                    ActionButton2.Visible = False
-                    FirstButton.Visible = False
-                    ActionButton1.Visible = False
+                    btnReject.Visible = False
+                    btnRemake.Visible = False
+                    btnRework.Visible = False
                     Dim sta As Station = LabelPrinting.CurrentStation
                     If sta.remake = True Then
-                        ' FirstButton spans 30 to 260 across and 30 to 255 down, which overlaps
+                        ' btnRemake spans 30 to 260 across and 30 to 255 down, which overlaps
                         ' both small buttons placed at top 10. Remake is brought to front first,
                         ' so the rework and reject buttons stay on top of it.
-                        FirstButton.Height = 225
-                        FirstButton.Width = 230
-                        FirstButton.Top = 30
-                        FirstButton.Left = 30
-                        FirstButton.Visible = True
-                        FirstButton.BringToFront()
+                        btnRemake.Height = 225
+                        btnRemake.Width = 230
+                        btnRemake.Top = 30
+                        btnRemake.Left = 30
+                        btnRemake.Visible = True
+                        btnRemake.BringToFront()
                     End If
                     If sta.rework = True Then
-                        ActionButton1.Height = 65
-                        ActionButton1.Width = 65
-                        ActionButton1.Top = 10
-                        ActionButton1.Left = 135
-                        ActionButton1.Visible = True
-                        ActionButton1.BringToFront()
+                        btnRework.Height = 65
+                        btnRework.Width = 65
+                        btnRework.Top = 10
+                        btnRework.Left = 135
+                        btnRework.Visible = True
+                        btnRework.BringToFront()
                     End If
 
                     If sta.reject = True Then
-                        ActionButton2.Height = 65
-                        ActionButton2.Width = 65
-                        ActionButton2.Top = 10
-                        ActionButton2.Left = 220
-                        ActionButton2.Visible = True
-                        ActionButton2.BringToFront()
+                        btnReject.Height = 65
+                        btnReject.Width = 65
+                        btnReject.Top = 10
+                        btnReject.Left = 220
+                        btnReject.Visible = True
+                        btnReject.BringToFront()
                     End If
                     sta = Nothing
                 End If
@@ -203,9 +188,9 @@ Namespace CabineTRACK_Mobile
 
         Private Sub HideActionButtons()
             Try
-                FirstButton.Visible = False
-                ActionButton1.Visible = False
-                ActionButton2.Visible = False
+                btnRemake.Visible = False
+                btnRework.Visible = False
+                btnReject.Visible = False
             Catch ex As Exception
                 AppLogger.LogMsgUncond(LogLevel.Error, "{0}: {1} {2}", Name, "Exception occured {0}", ex.ToString())
             End Try

@@ -18,22 +18,22 @@ Partial Public Class frmProcess
                 ' unlisted ones, turns it off.
                 Select Case Status
                     Case LLRPControl.CtrlState.Idle
-                        PollTimer2.Enabled = True
+                        tmrFlash.Enabled = True
                         ' Idle without a connection leaves the label colour unchanged.
-                        If _llrpControl.IsConnected Then StatusLabel.BackColor = Color.LimeGreen
+                        If _llrpControl.IsConnected Then lblReaderStatus.BackColor = Color.LimeGreen
                     Case LLRPControl.CtrlState.Faulted
-                        StatusLabel.BackColor = Color.Red
-                        PollTimer2.Enabled = False
+                        lblReaderStatus.BackColor = Color.Red
+                        tmrFlash.Enabled = False
                     Case LLRPControl.CtrlState.Stopped
-                        PollTimer2.Enabled = True
-                        StatusLabel.BackColor = Color.Red
+                        tmrFlash.Enabled = True
+                        lblReaderStatus.BackColor = Color.Red
                     Case LLRPControl.CtrlState.ReadingTag
-                        StatusLabel.BackColor = Color.LimeGreen
-                        PollTimer2.Enabled = False
+                        lblReaderStatus.BackColor = Color.LimeGreen
+                        tmrFlash.Enabled = False
                     Case LLRPControl.CtrlState.WritingTag
-                        PollTimer2.Enabled = False
+                        tmrFlash.Enabled = False
                     Case Else
-                        PollTimer2.Enabled = False
+                        tmrFlash.Enabled = False
                 End Select
             End If
         Catch ex As System.Exception
@@ -43,20 +43,20 @@ Partial Public Class frmProcess
 
     Private Sub SetReadingTag(ByVal MainFormIsActive As Boolean)
         Try
-            ' _featureFlagTwo holds the previous active state, so reading starts or stops only on
+            ' _isReadingTag holds the previous active state, so reading starts or stops only on
             ' a change.
-            If MainFormIsActive And _featureFlagTwo = False Then
+            If MainFormIsActive And _isReadingTag = False Then
                 AppLogger.LogMsg(LogLevel.Fine, "Started tag read due to active form.")
                 _llrpControl.StartReadTag()
             End If
-            If MainFormIsActive <> True And _featureFlagTwo = True Then
+            If MainFormIsActive <> True And _isReadingTag = True Then
                 AppLogger.LogMsg(LogLevel.Fine, "Stopped tag read due to inactive form.")
                 _llrpControl.StopReadTag()
             End If
 
             ' Skipped if StartReadTag or StopReadTag throws, so the next call retries the same
             ' change.
-            _featureFlagTwo = MainFormIsActive
+            _isReadingTag = MainFormIsActive
         Catch ex As System.Exception
             AppLogger.LogMsgUncond(LogLevel.Err, "Exception in {0} {1}() : {2}", Me.Name, "MainFormActivated", ex.ToString())
         End Try

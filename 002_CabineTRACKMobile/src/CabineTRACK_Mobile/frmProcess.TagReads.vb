@@ -9,9 +9,6 @@ Namespace CabineTRACK_Mobile
 Partial Public Class frmProcess
     Inherits System.Windows.Forms.Form
 
-#Region " ************************************************ Declarations "
-
-#End Region
 
     Private Sub ProcessTagReads(ByVal mReader As LLRPControl, ByVal MyTagReadData As List(Of LLRPControl.TagActivity))
         Try
@@ -48,18 +45,18 @@ Partial Public Class frmProcess
                     Next
                 End If
                 ' When more than one distinct tag answers, the batch is not processed at all. Only
-                ' the warning is shown, and the alert panel and PollTimer stay on until the screen
+                ' the warning is shown, and the alert panel and tmrMsg stay on until the screen
                 ' is reset.
                 If listuniqueTags.Count > 1 Then
                     Me.SetReadingTag(True)
                     ' The count in the alert message is the raw number of reads, including
                     ' duplicates, not the number of distinct tags.
-                    StatusLabel2.Text = My.Resources.PROMPT_MULTI_TAG_READ
+                    lblMsg.Text = My.Resources.PROMPT_MULTI_TAG_READ
                     _alertSound.Play()
                     Application.DoEvents()
-                    AlertLabel.Text = String.Format(My.Resources.PROMPT_MULTI_TAG_WARNING_MSG, MyTagReadData.Count.ToString)
-                    Me.AlertPanel.Visible = True
-                    Me.PollTimer.Enabled = True
+                    lblError.Text = String.Format(My.Resources.PROMPT_MULTI_TAG_WARNING_MSG, MyTagReadData.Count.ToString)
+                    Me.pnlErrorMsg.Visible = True
+                    Me.tmrMsg.Enabled = True
                     Exit Sub
                 Else
                     For Each objTagActivity In listuniqueTags
@@ -81,13 +78,13 @@ Partial Public Class frmProcess
                             Continue For
                         End Try
 
-                        ' _filterText holds the last TID acted on, so repeated reads of the same
+                        ' _lastTid holds the last TID acted on, so repeated reads of the same
                         ' tag are ignored until another tag is read. Reads with a blank TID are
                         ' ignored too.
-                        If (Me._filterText <> strTag) And (strTag.Trim <> String.Empty) Then
-                            Me._filterText = strTag
+                        If (Me._lastTid <> strTag) And (strTag.Trim <> String.Empty) Then
+                            Me._lastTid = strTag
 
-                            Me.ReadTimer.Enabled = True
+                            Me.tmrClearLastTag.Enabled = True
 
                             'Reset the current tag record object
                             Me._currentTag = Nothing
@@ -106,8 +103,8 @@ Partial Public Class frmProcess
                                 Call Me.SetReadingTag(True)
 
                                 Try
-                                    Me._primarySound.Play()
-                                    Me.StatusLabel2.Text = My.Resources.PROMPT_OMEGA_TAG
+                                    Me._tagReadSound.Play()
+                                    Me.lblMsg.Text = My.Resources.PROMPT_OMEGA_TAG
                                     Windows.Forms.Application.DoEvents()
                                 Catch ex As Exception
 
@@ -131,12 +128,12 @@ Partial Public Class frmProcess
                                         'check if the tag is empty (new)
                                         If (String.IsNullOrEmpty(Me._dailyRecord.tag_id.Trim)) Then
                                             'New TAG:  display error     
-                                            Me.AlertLabel.Text = String.Format(My.Resources.PROMPT_OMEGA_TAG_ERROR, Me._currentTag.SerialNumber)
+                                            Me.lblError.Text = String.Format(My.Resources.PROMPT_OMEGA_TAG_ERROR, Me._currentTag.SerialNumber)
                                             ' Every alert path shows the panel and enables
-                                            ' PollTimer. ResetScreen is where both are turned off
+                                            ' tmrMsg. ResetScreen is where both are turned off
                                             ' again.
-                                            Me.AlertPanel.Visible = True
-                                            Me.PollTimer.Enabled = True
+                                            Me.pnlErrorMsg.Visible = True
+                                            Me.tmrMsg.Enabled = True
 
                                             'play sound
                                             Me._alertSound.Play()
@@ -149,12 +146,12 @@ Partial Public Class frmProcess
                                             'check if the tag is E
                                             If (Me._dailyRecord.tag_id <> strTag) Then
                                                 'TAG Mismatch. Display Error
-                                                Me.AlertLabel.Text = String.Format(My.Resources.PROMPT_TAG_MISMATCH, Me._currentTag.SerialNumber)
+                                                Me.lblError.Text = String.Format(My.Resources.PROMPT_TAG_MISMATCH, Me._currentTag.SerialNumber)
                                                 ' The emptiness test trims tag_id, but this
                                                 ' comparison does not. A tag_id with padding
                                                 ' therefore counts as a mismatch.
-                                                Me.AlertPanel.Visible = True
-                                                Me.PollTimer.Enabled = True
+                                                Me.pnlErrorMsg.Visible = True
+                                                Me.tmrMsg.Enabled = True
 
                                                 'play sound
                                                 Me._alertSound.Play()
@@ -170,8 +167,8 @@ Partial Public Class frmProcess
                                                 ' from an earlier scan is never carried into this
                                                 ' one. CheckIn and the default case leave these
                                                 ' fields empty.
-                                                Me._pendingTag2 = Nothing
-                                                Me._firstText = String.Empty
+                                                Me._pendingOmegaTag = Nothing
+                                                Me._pendingTid = String.Empty
                                                 Me._pendingAction = String.Empty
 
                                                 'Take different actions based on process mode
@@ -183,11 +180,11 @@ Partial Public Class frmProcess
                                                     Case LabelPrinting.ScanAction.Remake
 
                                                         'control process (checkout)
-                                                        Me.StatusLabel2.Text = My.Resources.PROCESS_TITLE_OUT_ROT
+                                                        Me.lblMsg.Text = My.Resources.PROCESS_TITLE_OUT_ROT
 
                                                         'Set operable object
-                                                        Me._pendingTag2 = Me._currentTag
-                                                        Me._firstText = strTag
+                                                        Me._pendingOmegaTag = Me._currentTag
+                                                        Me._pendingTid = strTag
 
                                                         Me._pendingAction = My.Resources.PROCESS_TITLE_OUT_ROT
                                                         Call Me.InitializeProcess(My.Resources.PROCESS_TITLE_OUT_ROT)
@@ -195,11 +192,11 @@ Partial Public Class frmProcess
                                                     Case LabelPrinting.ScanAction.Rework
 
                                                         'control process (Paint)
-                                                        Me.StatusLabel2.Text = My.Resources.PROCESS_TITLE_PAINT
+                                                        Me.lblMsg.Text = My.Resources.PROCESS_TITLE_PAINT
 
                                                         'Set operable object
-                                                        Me._pendingTag2 = Me._currentTag
-                                                        Me._firstText = strTag
+                                                        Me._pendingOmegaTag = Me._currentTag
+                                                        Me._pendingTid = strTag
 
                                                         Me._pendingAction = My.Resources.PROCESS_TITLE_PAINT
                                                         Call Me.InitializeProcess(My.Resources.PROCESS_TITLE_PAINT)
@@ -207,11 +204,11 @@ Partial Public Class frmProcess
                                                     Case LabelPrinting.ScanAction.Reject
 
                                                         'control process (Shipping)
-                                                        Me.StatusLabel2.Text = My.Resources.PROCESS_TITLE_SHIPPING
+                                                        Me.lblMsg.Text = My.Resources.PROCESS_TITLE_SHIPPING
 
                                                         'Set operable object
-                                                        Me._pendingTag2 = Me._currentTag
-                                                        Me._firstText = strTag
+                                                        Me._pendingOmegaTag = Me._currentTag
+                                                        Me._pendingTid = strTag
 
                                                         Me._pendingAction = My.Resources.PROCESS_TITLE_SHIPPING
                                                         Call Me.InitializeProcess(My.Resources.PROCESS_TITLE_SHIPPING)
@@ -224,9 +221,9 @@ Partial Public Class frmProcess
                                                     Case Else
 
                                                         'unable to support yet
-                                                        Me.PollTimer.Enabled = True
+                                                        Me.tmrMsg.Enabled = True
                                                         ' Any action not listed is handled the same way as
-                                                        ' CheckIn, but with PollTimer switched on first.
+                                                        ' CheckIn, but with tmrMsg switched on first.
                                                         Call Me.ProcessOmegaRequest(Me._currentTag, strTag)
                                                 End Select
                                             End If
@@ -236,12 +233,12 @@ Partial Public Class frmProcess
                                         'check if the tag is empty (new)
                                         If (String.IsNullOrEmpty(Me._dailyRecord.tag_id.Trim)) Then
                                             'New TAG:  display error     
-                                            Me.AlertLabel.Text = String.Format(My.Resources.PROMPT_OMEGA_TAG_ERROR, Me._currentTag.SerialNumber)
+                                            Me.lblError.Text = String.Format(My.Resources.PROMPT_OMEGA_TAG_ERROR, Me._currentTag.SerialNumber)
                                             ' At the loading station only new and mismatched tags
                                             ' are reported. A matching tag ends with no alert and
                                             ' no action started.
-                                            Me.AlertPanel.Visible = True
-                                            Me.PollTimer.Enabled = True
+                                            Me.pnlErrorMsg.Visible = True
+                                            Me.tmrMsg.Enabled = True
 
                                             'play sound
                                             Me._alertSound.Play()
@@ -251,9 +248,9 @@ Partial Public Class frmProcess
 
                                         ElseIf (Me._dailyRecord.tag_id <> strTag) Then
                                             'TAG Mismatch. Display Error
-                                            Me.AlertLabel.Text = String.Format(My.Resources.PROMPT_TAG_MISMATCH, Me._currentTag.SerialNumber)
-                                            Me.AlertPanel.Visible = True
-                                            Me.PollTimer.Enabled = True
+                                            Me.lblError.Text = String.Format(My.Resources.PROMPT_TAG_MISMATCH, Me._currentTag.SerialNumber)
+                                            Me.pnlErrorMsg.Visible = True
+                                            Me.tmrMsg.Enabled = True
 
                                             'play sound
                                             Me._alertSound.Play()
@@ -265,9 +262,9 @@ Partial Public Class frmProcess
                                 Else
 
                                     'TAG Not Found
-                                    Me.AlertLabel.Text = String.Format(My.Resources.PROMPT_MSG_DATA_NOT_RETRIEVED, Me._currentTag.SerialNumber)
-                                    Me.AlertPanel.Visible = True
-                                    Me.PollTimer.Enabled = True
+                                    Me.lblError.Text = String.Format(My.Resources.PROMPT_MSG_DATA_NOT_RETRIEVED, Me._currentTag.SerialNumber)
+                                    Me.pnlErrorMsg.Visible = True
+                                    Me.tmrMsg.Enabled = True
 
                                     'play a tag read and status (error) beep
                                     Me._alertSound.Play()
@@ -278,9 +275,9 @@ Partial Public Class frmProcess
                                 End If
                             Else
 
-                                Me.AlertLabel.Text = My.Resources.PROMPT_TAG_NOT_VALID
-                                Me.AlertPanel.Visible = True
-                                Me.PollTimer.Enabled = True
+                                Me.lblError.Text = My.Resources.PROMPT_TAG_NOT_VALID
+                                Me.pnlErrorMsg.Visible = True
+                                Me.tmrMsg.Enabled = True
 
                                 'play sound
                                 Me._alertSound.Play()
@@ -306,15 +303,15 @@ Partial Public Class frmProcess
     ''' Each tick swaps the status label between LimeGreen with black text and DarkGreen with white
     ''' text. If it starts in any other color, the first tick sets LimeGreen.
     ''' </summary>
-    Private Sub ToggleIndicatorColor(ByVal sender As Object, ByVal e As EventArgs) Handles PollTimer2.Tick
+    Private Sub ToggleIndicatorColor(ByVal sender As Object, ByVal e As EventArgs) Handles tmrFlash.Tick
         Try
-            If StatusLabel.BackColor = Color.LimeGreen Then
-                StatusLabel.BackColor = Color.DarkGreen
-                StatusLabel.ForeColor = Color.White
+            If lblReaderStatus.BackColor = Color.LimeGreen Then
+                lblReaderStatus.BackColor = Color.DarkGreen
+                lblReaderStatus.ForeColor = Color.White
 
             Else
-                StatusLabel.BackColor = Color.LimeGreen
-                StatusLabel.ForeColor = Color.Black
+                lblReaderStatus.BackColor = Color.LimeGreen
+                lblReaderStatus.ForeColor = Color.Black
 
             End If
         Catch ex As Exception
@@ -323,22 +320,22 @@ Partial Public Class frmProcess
     End Sub
 
     ''' <summary>
-    ''' Returns the screen to the waiting-for-scan state: alert hidden, inputs cleared, PollTimer
+    ''' Returns the screen to the waiting-for-scan state: alert hidden, inputs cleared, tmrMsg
     ''' off and scan action unassigned.
     ''' </summary>
     Private Sub ResetScreen()
         Try
             'reset
-            Me.AlertPanel.Visible = False
+            Me.pnlErrorMsg.Visible = False
 
             'set the form text
             Me.Text = String.Format(Me.Tag.ToString, LabelPrinting.ReportPrefix)
 
             Call Me.ClearInputControls()
-            Me.PollTimer.Enabled = False
+            Me.tmrMsg.Enabled = False
 
             'notify user
-            Me.StatusLabel2.Text = My.Resources.PROMPT_SCAN
+            Me.lblMsg.Text = My.Resources.PROMPT_SCAN
 
             'always switch the scan action back to the unassigned value for a fresh start
             LabelPrinting.CurrentAction = LabelPrinting.ScanAction.None
@@ -347,9 +344,9 @@ Partial Public Class frmProcess
             ' shown. Other stations let ConfigureStationButtons decide.
             If LabelPrinting.CurrentStation.StationNum = StationNumber.Loading Then
 
-                Me.ActionButton2.Enabled = True
-                Me.FirstButton.Enabled = True
-                Me.ActionButton1.Enabled = True
+                Me.btnReject.Enabled = True
+                Me.btnRemake.Enabled = True
+                Me.btnRework.Enabled = True
 
                 ' Hiding before showing makes the action buttons start from a known hidden state.
                 Call Me.HideActionButtons()
