@@ -82,7 +82,7 @@ Public Class PrintingTests
             form.PrintButton.PerformClick()
             Assert.True(mPrinter.WaitFor("^FDTEST-FORMAT^FS^FO20,54^A0N,28,28^FDTEST-EPC^FS"))
             Assert.Contains("^FDTEST-REPACK^FS", mPrinter.Received())
-            form.SecondMenuItem.PerformClick()
+            form.CalibrateMenuItem.PerformClick()
             Assert.True(mPrinter.WaitFor("~jc"))
 
             ' An address typed in is the one the form's printer then uses.

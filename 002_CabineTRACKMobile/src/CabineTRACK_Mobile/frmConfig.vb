@@ -71,7 +71,7 @@ Public Class frmConfig
 
         ' Validate form.
         If Not Me.mFV.IsControlValid(Me.InitPowerTextBox) Then
-            Dim r As DialogResult = MessageBox.Show( _
+            MessageBox.Show( _
               "Please enter a valid initial power.", _
               "CabineTRACK Mobile", _
               MessageBoxButtons.OK, MessageBoxIcon.Exclamation, _
@@ -83,7 +83,7 @@ Public Class frmConfig
 
         ' Validate form.
         If Not Me.mFV.IsControlValid(Me.InventoryPowerTextBox) Then
-            Dim r As DialogResult = MessageBox.Show( _
+            MessageBox.Show( _
               "Please enter a valid inventory power.", _
               "CabineTRACK Mobile", _
               MessageBoxButtons.OK, MessageBoxIcon.Exclamation, _
@@ -95,7 +95,7 @@ Public Class frmConfig
 
         ' Validate the host IP address field.
         If Not Me.mFV.IsControlValid(Me.HostIpTextBox) Then
-            Dim r As DialogResult = MessageBox.Show( _
+            MessageBox.Show( _
               "Please enter a valid host IP address.", _
               "CabineTRACK Mobile", _
               MessageBoxButtons.OK, MessageBoxIcon.Exclamation, _
@@ -107,7 +107,7 @@ Public Class frmConfig
 
         ' Checked only after all three text fields pass; just the first failing check is reported.
         If Antenna1CheckBox.Checked = False And Antenna2CheckBox.Checked = False Then
-            Dim r As DialogResult = MessageBox.Show( _
+            MessageBox.Show( _
               "Please select at least one antenna.", _
               "CabineTRACK Mobile", _
               MessageBoxButtons.OK, MessageBoxIcon.Exclamation, _

@@ -31,12 +31,12 @@ Partial Class frmLocate
         Me.TmrTagTimeout = New System.Windows.Forms.Timer()
         Me.VerticalProgressbar1 = New VerticalProgressbar()
         Me.LblVersion = New System.Windows.Forms.Label()
-        Me.MenuItem1 = New System.Windows.Forms.MenuItem()
+        Me.CloseMenuItem = New System.Windows.Forms.MenuItem()
         Me.SuspendLayout()
         '
         'MainMenu1
         '
-        Me.MainMenu1.MenuItems.Add(Me.MenuItem1)
+        Me.MainMenu1.MenuItems.Add(Me.CloseMenuItem)
         '
         'BtnLocate
         '
@@ -80,9 +80,9 @@ Partial Class frmLocate
         Me.LblVersion.Tag = "V: {0}"
         Me.LblVersion.Text = "V: 1.0.0.0"
         '
-        'MenuItem1
+        'CloseMenuItem
         '
-        Me.MenuItem1.Text = "Close"
+        Me.CloseMenuItem.Text = "Close"
         '
         'frmLocate
         '
@@ -110,6 +110,6 @@ Partial Class frmLocate
     Friend WithEvents VerticalProgressbar1 As VerticalProgressbar
     Friend WithEvents TmrTagTimeout As System.Windows.Forms.Timer
     Friend WithEvents LblVersion As System.Windows.Forms.Label
-    Friend WithEvents MenuItem1 As System.Windows.Forms.MenuItem
+    Friend WithEvents CloseMenuItem As System.Windows.Forms.MenuItem
 End Class
 End Namespace

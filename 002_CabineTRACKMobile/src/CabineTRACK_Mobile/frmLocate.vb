@@ -51,8 +51,8 @@ Public Class frmLocate
                                   My.Application.PersistentAppDataDirectory, _
                                   GlobalVars.LogFname))
 
-            Dim rFidPresent As Boolean = Me.InitRFID()
-            Dim audioPresent As Boolean = Me.InitAudio()
+            Me.InitRFID()
+            Me.InitAudio()
             ' A due time of -1 creates the beep timer stopped. The 100 ms period has no effect
             ' until Change is called with a real due time.
             tmrEmitBeep = New System.Threading.Timer(AddressOf Me.tmrEmitBeep_Elapsed, Nothing, -1, 100)
@@ -247,7 +247,7 @@ Public Class frmLocate
                         ' This reading gets its own period and restarts the beep timer on every
                         ' read. lastBeepFreq is left unchanged here.
                         If perc = GlobalVars.sameTargetReading Then
-                            Dim ok As Boolean = Me.tmrEmitBeep.Change(0, GlobalVars.sameTargetBeepFreq)
+                            Me.tmrEmitBeep.Change(0, GlobalVars.sameTargetBeepFreq)
                         Else
                             ' Clamps the period so it never drops below GlobalVars.startBeepFreq,
                             ' however high the reading.
@@ -321,7 +321,7 @@ Public Class frmLocate
             Me.TmrTagTimeout.Enabled = False
             ' With no location read for the timeout interval, beeping stops and the bar drops to
             ' zero.
-            Dim changed As Boolean = Me.tmrEmitBeep.Change(-1, 100)
+            Me.tmrEmitBeep.Change(-1, 100)
             Me.lastBeepFreq = GlobalVars.startBeepFreq
             Me.VerticalProgressbar1.Value = 0
 
@@ -332,7 +332,7 @@ Public Class frmLocate
 
 #End Region
 
-    Private Sub MenuItem1_Click(sender As Object, e As EventArgs) Handles MenuItem1.Click
+    Private Sub MenuItem1_Click(sender As Object, e As EventArgs) Handles CloseMenuItem.Click
         Me.Close()
     End Sub
 End Class

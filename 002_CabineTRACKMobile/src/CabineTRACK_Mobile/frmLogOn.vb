@@ -79,12 +79,10 @@ Public Class frmLogOn
                     ' reference.
                     Me.Close()
                 Else
-                    Dim lxX As MsgBoxResult
-                    lxX = MsgBox("Not a valid station.", MsgBoxStyle.Exclamation, "Invalid Station")
+                    MsgBox("Not a valid station.", MsgBoxStyle.Exclamation, "Invalid Station")
                 End If
             Else
-                Dim lxX As MsgBoxResult
-                lxX = MsgBox("Not a valid station.", MsgBoxStyle.Exclamation, "Invalid Station")
+                MsgBox("Not a valid station.", MsgBoxStyle.Exclamation, "Invalid Station")
                 NameValueLabel.Text = String.Empty
                 LabelPrinting.ReportSuffix = String.Empty
                 LabelPrinting.ReportPrefix = String.Empty

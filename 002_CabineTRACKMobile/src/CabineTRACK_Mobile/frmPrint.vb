@@ -11,11 +11,11 @@ Public Class frmPrint
     Public mDailyRecrd As DailyRecord = Nothing
     Public mStationRw As Station
 
-    Private Sub MenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CloseMenuItem.Click
+    Private Sub CloseMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CloseMenuItem.Click
         Me.Close()
     End Sub
 
-    Private Sub MenuItem2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CalibrateMenuItem.Click
+    Private Sub CalibrateMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CalibrateMenuItem.Click
         LabelPrinting.Printer.CalibrateLabel()
     End Sub
 
@@ -26,7 +26,7 @@ Public Class frmPrint
             RemoveHandler LabelPrinting.Printer.ConnectionStatusChanged, AddressOf OnConnectionStatusChanged
             RemoveHandler LabelPrinting.Printer.LabelPrinted, AddressOf OnLabelPrinted
             RemoveHandler LabelPrinting.Printer.PrintQueueEmpty, AddressOf OnPrintQueueEmpty
-            RemoveHandler LabelPrinting.Printer.StatusChange, AddressOf OnSatusChange
+            RemoveHandler LabelPrinting.Printer.StatusChange, AddressOf OnStatusChange
         Catch ex As Exception
             AppLogger.LogMsgUncond(LogLevel.ERR, LOG_MSG_FORMAT, Me.Name, "BEGIN ERROR", ex.ToString())
         End Try
@@ -39,7 +39,7 @@ Public Class frmPrint
             AddHandler LabelPrinting.Printer.ConnectionStatusChanged, AddressOf OnConnectionStatusChanged
             AddHandler LabelPrinting.Printer.LabelPrinted, AddressOf OnLabelPrinted
             AddHandler LabelPrinting.Printer.PrintQueueEmpty, AddressOf OnPrintQueueEmpty
-            AddHandler LabelPrinting.Printer.StatusChange, AddressOf OnSatusChange
+            AddHandler LabelPrinting.Printer.StatusChange, AddressOf OnStatusChange
 
             Me.Text = mStationRw.StationNum.ToString & SPACE_CHAR & Me.Text
 
@@ -122,7 +122,7 @@ Public Class frmPrint
     End Sub
 
 
-    Private Sub OnSatusChange(ByVal sender As PrinterControl, ByVal ctrlState As PrinterControl.CtrlState)
+    Private Sub OnStatusChange(ByVal sender As PrinterControl, ByVal ctrlState As PrinterControl.CtrlState)
 
     End Sub
 

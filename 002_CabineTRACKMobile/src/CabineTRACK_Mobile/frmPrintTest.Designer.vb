@@ -26,14 +26,14 @@ Partial Class frmPrintTest
         Me.PrinterStatusLabel = New System.Windows.Forms.Label
         Me.IpAddressLabel = New System.Windows.Forms.Label
         Me.IpAddressTextBox = New System.Windows.Forms.TextBox
-        Me.FirstMenuItem = New System.Windows.Forms.MenuItem
-        Me.SecondMenuItem = New System.Windows.Forms.MenuItem
+        Me.ExitMenuItem = New System.Windows.Forms.MenuItem
+        Me.CalibrateMenuItem = New System.Windows.Forms.MenuItem
         Me.SuspendLayout()
         '
         'MainMenu1
         '
-        Me.MainMenu1.MenuItems.Add(Me.FirstMenuItem)
-        Me.MainMenu1.MenuItems.Add(Me.SecondMenuItem)
+        Me.MainMenu1.MenuItems.Add(Me.ExitMenuItem)
+        Me.MainMenu1.MenuItems.Add(Me.CalibrateMenuItem)
         '
         'ListTextBox
         '
@@ -73,13 +73,13 @@ Partial Class frmPrintTest
         Me.IpAddressTextBox.Size = New System.Drawing.Size(152, 22)
         Me.IpAddressTextBox.TabIndex = 4
         '
-        'FirstMenuItem
+        'ExitMenuItem
         '
-        Me.FirstMenuItem.Text = "Exit"
+        Me.ExitMenuItem.Text = "Exit"
         '
-        'SecondMenuItem
+        'CalibrateMenuItem
         '
-        Me.SecondMenuItem.Text = "Calibrate"
+        Me.CalibrateMenuItem.Text = "Calibrate"
         '
         'frmPrintTest
         '
@@ -104,7 +104,7 @@ Partial Class frmPrintTest
     Friend WithEvents PrinterStatusLabel As System.Windows.Forms.Label
     Friend WithEvents IpAddressLabel As System.Windows.Forms.Label
     Friend WithEvents IpAddressTextBox As System.Windows.Forms.TextBox
-    Friend WithEvents FirstMenuItem As System.Windows.Forms.MenuItem
-    Friend WithEvents SecondMenuItem As System.Windows.Forms.MenuItem
+    Friend WithEvents ExitMenuItem As System.Windows.Forms.MenuItem
+    Friend WithEvents CalibrateMenuItem As System.Windows.Forms.MenuItem
 End Class
 End Namespace

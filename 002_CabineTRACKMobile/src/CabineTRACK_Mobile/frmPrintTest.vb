@@ -44,12 +44,12 @@ Public Class frmPrintTest
         End Try
     End Sub
 
-    Private Sub FirstMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FirstMenuItem.Click
+    Private Sub FirstMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExitMenuItem.Click
         'exit
         Me.Close()
     End Sub
 
-    Private Sub SecondMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SecondMenuItem.Click
+    Private Sub SecondMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CalibrateMenuItem.Click
         'calibrate
         Global.App.Configuration.LabelPrinting.Printer.CalibrateLabel()
     End Sub
@@ -118,7 +118,7 @@ Public Class frmPrintTest
             'don't update the count, unless this worked and we are waiting for a print clear
             If p_LabelResult And String.IsNullOrEmpty(p_Data) = False Then
                 'this is a clear type, let's see where the labels on hand is at here.
-                Dim parts As String() = p_Data.Split(CChar(":"))
+                Dim parts As String() = p_Data.Split(":"c)
                 temp_count = 0 'set to zero
                 ' Data with no colon or with more than one colon does not split into two parts and
                 ' is ignored.

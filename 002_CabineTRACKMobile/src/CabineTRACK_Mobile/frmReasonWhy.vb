@@ -102,13 +102,13 @@ Public Class frmReasonWhy
                             ' The record is kept in Tag so the select handler can read it back
                             ' without a lookup.
                             Item.Tag = reason
-                            Dim addedItem As ListViewItem = Me.ReasonsListView.Items.Add(Item)
+                            Me.ReasonsListView.Items.Add(Item)
                         Next  ' reason
                         AppLogger.LogMsg(LogLevel.VERBOSE, prop.EnterMeth, Me.Name, prop.FrmReasonWhy, prop.TotalWhyCodesInfo & Me.ReasonsListView.Items.Count.ToString)
                     End If
                 End If
             End If
-            Dim focused As Boolean = Me.FilterTextBox.Focus()
+            Me.FilterTextBox.Focus()
             Me.FilterTextBox.SelectAll()
         Catch ex As Exception
             ' Any rows added before the exception stay in the list, and the form still opens.
@@ -169,7 +169,7 @@ Public Class frmReasonWhy
                 If selectedWhyCodeRow.Why = 0 And CInt(LabelPrinting.CurrentAction) = NumberTable.Literals(6064) Then
                     ' alert user that the why code is not selectable...
                     MsgBox(ToolConf.NotSelectableWhyCodeMSG0, MsgBoxStyle.OkOnly + MsgBoxStyle.Exclamation, ToolConf.NotSelectableWhyCodeTTLE)
-                    Dim focused As Boolean = Me.FilterTextBox.Focus()
+                    Me.FilterTextBox.Focus()
                     Me.FilterTextBox.SelectAll()
                     Exit Sub
                 End If
