@@ -213,29 +213,29 @@ Public Class PrinterControl : Inherits RenleTro.Threading.ThreadManager
             ' through lbl_12 at index 11.
             With pStation
                 If (String.IsNullOrEmpty(.Label01) = True) Then .Label01 = String.Empty
-                Dim idx1 As Integer = alPrintList.Add(.Label01)
+                alPrintList.Add(.Label01)
                 If (String.IsNullOrEmpty(.Label02) = True) Then .Label02 = String.Empty
-                Dim idx2 As Integer = alPrintList.Add(.Label02)
+                alPrintList.Add(.Label02)
                 If (String.IsNullOrEmpty(.Label03) = True) Then .Label03 = String.Empty
                 alPrintList.Add(.Label03)
                 If (String.IsNullOrEmpty(.Label04) = True) Then .Label04 = String.Empty
-                Dim idx4 As Integer = alPrintList.Add(.Label04)
+                alPrintList.Add(.Label04)
                 If (String.IsNullOrEmpty(.Label05) = True) Then .Label05 = String.Empty
-                Dim idx5 As Integer = alPrintList.Add(.Label05)
+                alPrintList.Add(.Label05)
                 If (String.IsNullOrEmpty(.Label06) = True) Then .Label06 = String.Empty
-                Dim idx6 As Integer = alPrintList.Add(.Label06)
+                alPrintList.Add(.Label06)
                 If (String.IsNullOrEmpty(.Label07) = True) Then .Label07 = String.Empty
                 alPrintList.Add(.Label07)
                 If (String.IsNullOrEmpty(.Label08) = True) Then .Label08 = String.Empty
-                Dim idx8 As Integer = alPrintList.Add(.Label08)
+                alPrintList.Add(.Label08)
                 If (String.IsNullOrEmpty(.Label09) = True) Then .Label09 = String.Empty
-                Dim idx9 As Integer = alPrintList.Add(.Label09)
+                alPrintList.Add(.Label09)
                 If (String.IsNullOrEmpty(.Label10) = True) Then .Label10 = String.Empty
-                Dim idx10 As Integer = alPrintList.Add(.Label10)
+                alPrintList.Add(.Label10)
                 If (String.IsNullOrEmpty(.Label11) = True) Then .Label11 = String.Empty
-                Dim idx11 As Integer = alPrintList.Add(.Label11)
+                alPrintList.Add(.Label11)
                 If (String.IsNullOrEmpty(.Label12) = True) Then .Label12 = String.Empty
-                Dim idx12 As Integer = alPrintList.Add(.Label12)
+                alPrintList.Add(.Label12)
             End With
         Catch ex As Exception
             RenleTro.Logger.AppLogger.LogMsg(RenleTro.Logger.LogLevel.Exception, "LoadDisplayList() Unhandled error loading ArrayList [{0}].", ex.ToString())
@@ -339,7 +339,7 @@ Public Class PrinterControl : Inherits RenleTro.Threading.ThreadManager
             Case CtrlEventId.Calibrate
                 SetState(CtrlState.Calibrating)
                 ' Calibration raises no LabelPrinted event, and its reply is read and dropped.
-                Dim bStatus As Boolean = SendCommand("~jc", Nothing)
+                SendCommand("~jc", Nothing)
             Case CtrlEventId.PrinterError
                 SetState(CtrlState.Faulted)
                 ' Data must be a Boolean. CType turns Nothing into False, which is handled as

@@ -252,7 +252,7 @@ Public Class ZebraComm
     Private Sub Timer_AutoEvent(stateInfo As Object)
         Dim waiting As AutoResetEvent = TryCast(stateInfo, AutoResetEvent)
         If waiting IsNot Nothing Then
-            Dim discard As Boolean = waiting.Set()
+            waiting.Set()
         End If
 
     End Sub

@@ -15,7 +15,7 @@ Friend Module LabelPrintJob
     ''' leaves message as the caller passed it. Returns True only when the label was sent.
     ''' </summary>
     Function PrintLabel(ByRef message As String) As Boolean
-        Dim b As Boolean = False
+        Dim printed As Boolean = False
         Try
 
             If LabelPrinting.Printer.IsConnected Then
@@ -47,7 +47,7 @@ Friend Module LabelPrintJob
                     Dim labelformat As String = CabineTRACK_Mobile.PrinterLabel.BuildLabelFormat(pt_lbl_start, pt_lbl_02_tollfree, pt_lbl_03_grainsample1, pt_lbl_04_grainsample2, pt_lbl_05_sealnumber, pt_lbl_06_railcarnumber, pt_lbl_07_railcartype, pt_lbl_08_volume, pt_lbl_09_product, pt_lbl_10_origin, pt_lbl_11_destination, pt_lbl_12_visualinspector)
                     RenleTro.Logger.AppLogger.LogMsg(RenleTro.Logger.LogLevel.DetailInfo, "Sending Itinerary Label:{0}", labelformat)
                     LabelPrinting.Printer.SendLabelFormat(labelformat)
-                    b = True
+                    printed = True
                     message = "Printer Action Complete."
                 Catch ex As Exception
                     RenleTro.Logger.AppLogger.LogMsgUncond(RenleTro.Logger.LogLevel.CriticalError, "{0}.{1}(): {2}", ModuleName, "printlabels", ex.ToString())
@@ -60,7 +60,7 @@ Friend Module LabelPrintJob
         Catch ex As Exception
             RenleTro.Logger.AppLogger.LogMsgUncond(RenleTro.Logger.LogLevel.CriticalError, "{0}.{1}(): {2}", ModuleName, "printlabels", ex.ToString())
         End Try
-        Return b
+        Return printed
     End Function
 
     ''' <summary>

@@ -61,11 +61,11 @@ Module LabelPrinting
             ' above, so changing those constants has no effect on this call. PlaySound signals
             ' failure by returning zero, not by throwing, so a sound that fails that way shows no
             ' message.
-            Dim result As Integer = PlaySound(fileName, NumberTable.GetValue(6184), NumberTable.GetValue(6188))
+            PlaySound(fileName, NumberTable.GetValue(6184), NumberTable.GetValue(6188))
         Catch ex As Exception
             ' MsgBox is modal, so the calling thread waits here until the user dismisses it. The
             ' full exception text, stack trace included, is appended to the table prefix.
-            Dim mr As MsgBoxResult = MsgBox(StringTable.GetString(11048) & ex.ToString(), CType(NumberTable.GetValue(6192), MsgBoxStyle))
+            MsgBox(StringTable.GetString(11048) & ex.ToString(), CType(NumberTable.GetValue(6192), MsgBoxStyle))
         End Try
     End Sub
     ''' <summary>
@@ -114,98 +114,98 @@ Module LabelPrinting
                 If String.IsNullOrEmpty(.DisplayLine01) Then
                     .DisplayLine01 = String.Empty
                 End If
-                Dim index01 As Integer = DisplayItems.Add(.DisplayLine01)
+                DisplayItems.Add(.DisplayLine01)
 
 
                 If String.IsNullOrEmpty(.DisplayLine02) Then
                     .DisplayLine02 = String.Empty
                 End If
-                Dim index02 As Integer = DisplayItems.Add(.DisplayLine02)
+                DisplayItems.Add(.DisplayLine02)
                 If String.IsNullOrEmpty(.DisplayLine03) Then
                     .DisplayLine03 = String.Empty
                 End If
-                Dim index03 As Integer = DisplayItems.Add(.DisplayLine03)
+                DisplayItems.Add(.DisplayLine03)
 
                 If String.IsNullOrEmpty(.DisplayLine04) Then
                     .DisplayLine04 = String.Empty
                 End If
-                Dim index04 As Integer = DisplayItems.Add(.DisplayLine04)
+                DisplayItems.Add(.DisplayLine04)
                 If String.IsNullOrEmpty(.DisplayLine05) Then
                     .DisplayLine05 = String.Empty
                 End If
-                Dim index05 As Integer = DisplayItems.Add(.DisplayLine05)
+                DisplayItems.Add(.DisplayLine05)
 
 
                 If String.IsNullOrEmpty(.DisplayLine06) Then
                     .DisplayLine06 = String.Empty
                 End If
-                Dim index06 As Integer = DisplayItems.Add(.DisplayLine06)
+                DisplayItems.Add(.DisplayLine06)
                 If String.IsNullOrEmpty(.DisplayLine07) Then
                     .DisplayLine07 = String.Empty
                 End If
-                Dim index07 As Integer = DisplayItems.Add(.DisplayLine07)
+                DisplayItems.Add(.DisplayLine07)
                 If String.IsNullOrEmpty(.DisplayLine08) Then
                     .DisplayLine08 = String.Empty
                 End If
-                Dim index08 As Integer = DisplayItems.Add(.DisplayLine08)
+                DisplayItems.Add(.DisplayLine08)
 
 
                 If String.IsNullOrEmpty(.DisplayLine09) Then
                     .DisplayLine09 = String.Empty
                 End If
-                Dim index09 As Integer = DisplayItems.Add(.DisplayLine09)
+                DisplayItems.Add(.DisplayLine09)
                 If String.IsNullOrEmpty(.DisplayLine10) Then
                     .DisplayLine10 = String.Empty
                 End If
-                Dim index10 As Integer = DisplayItems.Add(.DisplayLine10)
+                DisplayItems.Add(.DisplayLine10)
                 If String.IsNullOrEmpty(.DisplayLine11) Then
                     .DisplayLine11 = String.Empty
                 End If
-                Dim index11 As Integer = DisplayItems.Add(.DisplayLine11)
+                DisplayItems.Add(.DisplayLine11)
 
                 If String.IsNullOrEmpty(.DisplayLine12) Then
                     .DisplayLine12 = String.Empty
                 End If
-                Dim index12 As Integer = DisplayItems.Add(.DisplayLine12)
+                DisplayItems.Add(.DisplayLine12)
 
                 If String.IsNullOrEmpty(.DisplayLine13) Then
                     .DisplayLine13 = String.Empty
                 End If
-                Dim index13 As Integer = DisplayItems.Add(.DisplayLine13)
+                DisplayItems.Add(.DisplayLine13)
 
                 If String.IsNullOrEmpty(.DisplayLine14) Then
                     .DisplayLine14 = String.Empty
                 End If
-                Dim index14 As Integer = DisplayItems.Add(.DisplayLine14)
+                DisplayItems.Add(.DisplayLine14)
                 If String.IsNullOrEmpty(.DisplayLine15) Then
                     .DisplayLine15 = String.Empty
                 End If
-                Dim index15 As Integer = DisplayItems.Add(.DisplayLine15)
+                DisplayItems.Add(.DisplayLine15)
 
 
 
                 If String.IsNullOrEmpty(.DisplayLine16) Then
                     .DisplayLine16 = String.Empty
                 End If
-                Dim index16 As Integer = DisplayItems.Add(.DisplayLine16)
+                DisplayItems.Add(.DisplayLine16)
                 If String.IsNullOrEmpty(.DisplayLine17) Then
                     .DisplayLine17 = String.Empty
                 End If
-                Dim index17 As Integer = DisplayItems.Add(.DisplayLine17)
+                DisplayItems.Add(.DisplayLine17)
                 If String.IsNullOrEmpty(.DisplayLine18) Then
                     .DisplayLine18 = String.Empty
                 End If
-                Dim index18 As Integer = DisplayItems.Add(.DisplayLine18)
+                DisplayItems.Add(.DisplayLine18)
 
 
                 If String.IsNullOrEmpty(.DisplayLine19) Then
                     .DisplayLine19 = String.Empty
                 End If
-                Dim index19 As Integer = DisplayItems.Add(.DisplayLine19)
+                DisplayItems.Add(.DisplayLine19)
                 If String.IsNullOrEmpty(.DisplayLine20) Then
                     .DisplayLine20 = String.Empty
                 End If
-                Dim index20 As Integer = DisplayItems.Add(.DisplayLine20)
+                DisplayItems.Add(.DisplayLine20)
 
             End With
         Catch ex As Exception
