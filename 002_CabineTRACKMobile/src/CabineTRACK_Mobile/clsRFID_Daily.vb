@@ -168,7 +168,6 @@ Public Class clsRFID_Daily
         ''' </summary>
         Public Function GetValue(ByVal colName As String, ByVal rwDaily As DailyRecord) As String
             Dim rtnVal As String = String.Empty
-            Dim ex As Exception
 
             Try
                 With rwDaily
@@ -274,7 +273,7 @@ Public Class clsRFID_Daily
                         Case "tag_id" : rtnVal = .tag_id
                     End Select
                 End With
-            Catch ex
+            Catch ex As Exception
                 AppLogger.LogMsg(LogLevel.Error, "Exception in {0}.{1}:  {2}", clsName, "GetValue", ex.ToString)
             End Try
 
