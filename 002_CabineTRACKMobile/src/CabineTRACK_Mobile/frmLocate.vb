@@ -332,7 +332,7 @@ Public Class frmLocate
 
 #End Region
 
-    Private Sub MenuItem1_Click(sender As Object, e As EventArgs) Handles CloseMenuItem.Click
+    Private Sub CloseMenuItem_Click(sender As Object, e As EventArgs) Handles CloseMenuItem.Click
         Me.Close()
     End Sub
 End Class

@@ -44,12 +44,12 @@ Public Class frmPrintTest
         End Try
     End Sub
 
-    Private Sub FirstMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExitMenuItem.Click
+    Private Sub ExitMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExitMenuItem.Click
         'exit
         Me.Close()
     End Sub
 
-    Private Sub SecondMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CalibrateMenuItem.Click
+    Private Sub CalibrateMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CalibrateMenuItem.Click
         'calibrate
         Global.App.Configuration.LabelPrinting.Printer.CalibrateLabel()
     End Sub
